@@ -1759,12 +1759,12 @@ T_EXITE:
         If enc_dec Or dec_error Then
             Dim info As New System.IO.FileInfo(FILE_TREE_NAME)
             With info
-                .Attributes -= System.IO.FileAttributes.Hidden
+                .Attributes = .Attributes And Not System.IO.FileAttributes.Hidden
             End With
         Else
             Dim info As New System.IO.FileInfo(FILE_TREE_NAME)
             With info
-                .Attributes -= System.IO.FileAttributes.Normal
+                .Attributes = .Attributes And Not System.IO.FileAttributes.Normal
             End With
         End If
 
@@ -1808,12 +1808,12 @@ T_EXITE:
 
             Dim info As New System.IO.FileInfo(FILE_DATA_NAME)
             With info
-                .Attributes -= System.IO.FileAttributes.Hidden
+                .Attributes = .Attributes And Not System.IO.FileAttributes.Hidden
             End With
         Else
             Dim info As New System.IO.FileInfo(FILE_DATA_NAME)
             With info
-                .Attributes -= System.IO.FileAttributes.Normal
+                .Attributes = .Attributes And Not System.IO.FileAttributes.Normal
             End With
         End If
 
@@ -2690,7 +2690,7 @@ T_EXITE:
             dec_error = False
             Dim info As New System.IO.FileInfo(writeFileName)
             With info
-                .Attributes -= System.IO.FileAttributes.Hidden
+                .Attributes = .Attributes And Not System.IO.FileAttributes.Hidden
             End With
         Catch ex As Exception
             MsgBox("暗号化ファイルが壊れていると思われます。" + Chr(13) + Chr(10) + "データを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
@@ -2711,7 +2711,7 @@ T_EXITE:
         Else
             'bytesの長さがnewSize以上の時は、XORをとりながら、newBytesにコピー
             Dim i As Integer = 0
-            For j As Integer = newSize To bytes.Length - 1
+            For j As Integer = 0 To bytes.Length - 1
                 newBytes(i) = newBytes(i) Xor bytes(j)
                 i = i + 1
                 If newBytes.Length <= i Then

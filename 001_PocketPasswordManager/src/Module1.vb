@@ -4,6 +4,7 @@ Module Module1
     Public key_code As String
     Public enc_dec As Boolean
     Public dec_error As Boolean
+    Public enc_check As Boolean
     Public binary_tree_Fname As String
     Public tree_file_exists As Boolean
     Public data_file_exists As Boolean

@@ -490,13 +490,13 @@ Public Class Form1
         If enc_check = True Then
             Dim dai2 As New IO.FileInfo(FILE_TREE_NAME)
             With dai2
-                .Attributes -= IO.FileAttributes.Hidden
+                .Attributes = .Attributes And Not IO.FileAttributes.Hidden
             End With
 
         Else
             Dim cob2 As New IO.FileInfo(FILE_TREE_NAME)
             With cob2
-                .Attributes -= IO.FileAttributes.Normal
+                .Attributes = .Attributes And Not IO.FileAttributes.Normal
             End With
         End If
     End Sub
@@ -531,13 +531,13 @@ Public Class Form1
         If enc_check = True Or dec_error = True Then
             Dim dai As New IO.FileInfo(FILE_DATA_NAME)
             With dai
-                .Attributes -= IO.FileAttributes.Hidden
+                .Attributes = .Attributes And Not IO.FileAttributes.Hidden
             End With
 
         Else
             Dim cob As New IO.FileInfo(FILE_DATA_NAME)
             With cob
-                .Attributes -= IO.FileAttributes.Normal
+                .Attributes = .Attributes And Not IO.FileAttributes.Normal
             End With
         End If
     End Sub
@@ -764,6 +764,7 @@ no_delete:
             open_num1 = False
 
             For Each n In TreeView1.Nodes
+                If pass(wwx).TrPass = n.FullPath Then open_num1 = True
                 Call ActRecursive(n)
             Next n
             If open_num1 = False Then
@@ -2194,7 +2195,7 @@ no_delete:
             dec_error = False
             fi = New FileInfo(outFileName)
             With fi
-                .Attributes -= FileAttributes.Hidden
+                .Attributes = .Attributes And Not FileAttributes.Hidden
             End With
         Catch ex As Exception
             MsgBox("暗号化ファイルが壊れていると思われます。" & vbCrLf & "データを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
@@ -2213,7 +2214,7 @@ no_delete:
             Next
         Else
             pos = 0
-            For j = newSize To bytes.Length - 1
+            For j = 0 To bytes.Length - 1
                 newBytes(pos) = newBytes(pos) Xor bytes(j)
                 pos = pos + 1
                 If pos >= newBytes.Length Then
