@@ -34,7 +34,7 @@ Public Class FileConvTests
         Dim f = Open()
         Registered(f)
         Ui.Ctl(Of RadioButton)(f, "RadioButton2").Checked = True
-        Ui.File(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 2, "A", "A.B", "A.B.C", "D"))
+        Ui.File(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 2, {"A", "A.B", "A.B.C", "D"}))
         Ui.Click(f, "Button1")
         Ui.File(Files.Data(Path.Combine(Dir, "data.dat"), "A.B=ab", "A.B.C=abc"))
         Ui.Click(f, "Button2")
@@ -81,7 +81,7 @@ Public Class FileConvTests
 
     <Fact>
     Public Sub OpensEncryptedTreeFileWithTheKeyCode()
-        Dim plain = Files.Tree(Path.Combine(Dir, "tree.dat"), True, 0, "A", "A.B")
+        Dim plain = Files.Tree(Path.Combine(Dir, "tree.dat"), True, 0, {"A", "A.B"})
         PPM_File_Conv.Form1.EncryptFile(plain, "secret")
         File.Delete(plain)
         Ui.Run(Sub()
@@ -98,9 +98,9 @@ Public Class FileConvTests
 
     <Fact>
     Public Sub RefusesUnregisteredDamagedAndWronglyKeyedTreeFiles()
-        Files.Tree(Path.Combine(Dir, "free.dat"), False, 0, "A")
+        Files.Tree(Path.Combine(Dir, "free.dat"), False, 0, {"A"})
         File.WriteAllBytes(Path.Combine(Dir, "broken.ppm"), Enumerable.Range(1, 40).Select(Function(i) CByte(i * 7 Mod 256)).ToArray())
-        PPM_File_Conv.Form1.EncryptFile(Files.Tree(Path.Combine(Dir, "keyed.dat"), True, 0, "A"), "12345678")
+        PPM_File_Conv.Form1.EncryptFile(Files.Tree(Path.Combine(Dir, "keyed.dat"), True, 0, {"A"}), "12345678")
         Ui.Run(Sub()
                    Dim f = Open()
                    Registered(f)
@@ -247,7 +247,7 @@ Public Class FileConvTests
                    Dim f = Open()
                    Registered(f)
                    Ui.Ctl(Of RadioButton)(f, "RadioButton2").Checked = True
-                   Ui.File(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 3, "A", "D"))
+                   Ui.File(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 3, {"A", "D"}))
                    Ui.Click(f, "Button1")
                    Ui.File(Files.Data(Path.Combine(Dir, "data.dat"), "A=a", "X=x", "D=d"))
                    Ui.Click(f, "Button2")

@@ -7,7 +7,7 @@ Public Module Files
         Return New String(s.Select(Function(c) ChrW(AscW(c) + by)).ToArray())
     End Function
 
-    Public Function Tree(ByVal file As String, ByVal registered As Boolean, ByVal records As Integer, ByVal ParamArray nodes() As String) As String
+    Public Function Tree(ByVal file As String, ByVal registered As Boolean, ByVal records As Integer, ByVal nodes() As String, Optional ByVal enc As String = "enc_off") As String
         Dim n(10, 5, 5) As String
         For Each p In nodes
             Dim s = p.Split("."c)
@@ -23,7 +23,7 @@ Public Module Files
             End If
         Next
         n(0, 0, 1) = records.ToString()
-        n(0, 0, 2) = "enc_off"
+        n(0, 0, 2) = enc
         n(0, 0, 3) = "user"
         n(0, 0, 4) = "1111"
         n(1, 0, 1) = "broff"

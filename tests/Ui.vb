@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Test helper: runs the program's windows on a thread of their own and answers each modal dialog that
 ''' the code opens (message boxes, InputBox, file dialogs, the program's own forms) as a person would,

@@ -258,6 +258,7 @@ Partial Class Form1
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton8)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton11)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton9)
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ToolBar1.ImageList = Me.ImageList1
         Me.ToolBar1.Name = "ToolBar1"
         '

@@ -668,7 +668,7 @@ T_EXITE:
             box1_location_y = 30
             box1_size_x = myControl.Width / 2 - 5
             box1_size_input_x = myControl.Width - 15
-            box1_size_y = myControl.Size.Height - box1_location_y - 22 - 5
+            box1_size_y = myControl.ClientSize.Height - ToolBar1.Height - box1_location_y - 22 - 5
             box1_size_y_yoko = box1_size_y
             box2_location_x = myControl.Width - (box1_size_x + 5)
             box2_location_y = 30
@@ -1989,7 +1989,7 @@ T_EXITE:
                     End While
                     'ファイルクローズ
                     br.Close()
-                    If System.IO.File.Exists(cr_Filename) Then
+                    If cr_Filename.EndsWith(".001") And System.IO.File.Exists(cr_Filename) Then
                         System.IO.File.Delete(cr_Filename)
                     End If
                     cr_Filename = cr_Filename.Substring(0, cr_Filename.Length - 4) & ".dat"
