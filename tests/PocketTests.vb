@@ -265,4 +265,143 @@ Public Class PocketTests
                    Assert.Equal(h, Ui.Ctl(Of Panel)(m, "Panel1").Height)
                End Sub)
     End Sub
+    ''' <summary>Answers Form3: sets what the test gives, then presses OK.</summary>
+    Protected Shared Sub Options(ByVal choose As Action(Of Form))
+        Ui.Answer(Sub(f)
+                      choose(f)
+                      Ui.Click(f, "Frm3Button1")
+                  End Sub)
+    End Sub
+    ''' <summary>A registered, encrypted tree file (A, A.B) and data file (a record for A.B) named in the ini.</summary>
+    Private Sub EncryptedFiles()
+        PocketPasswordManager.Form1.EncryptFile(Files.Tree(InDir("PassNode.dat"), True, 1, {"A", "A.B"}, "enc_on"), "secret")
+        PocketPasswordManager.Form1.EncryptFile(Files.Data(InDir("mydata.dat"), "A.B=ab"), "secret")
+        File.Delete(InDir("PassNode.dat"))
+        File.Delete(InDir("mydata.dat"))
+        File.WriteAllLines(IniFile, {InDir("PassNode.ppm"), InDir("mydata.ppm")})
+    End Sub
+
+    <Fact>
+    Public Sub ColoursAndMaskingShowAtOnceAndComeBackAfterARestart()
+        Ui.Run(Sub()
+                   Dim m = Started()
+                   Options(Sub(f)
+                               Ui.Ctl(Of ComboBox)(f, "Frm3ComboBox1").SelectedItem = "Yellow"
+                               Ui.Ctl(Of ComboBox)(f, "Frm3ComboBox8").SelectedItem = "Navy"
+                               Ui.Ctl(Of CheckBox)(f, "Frm3CheckBox1").Checked = True
+                           End Sub)
+                   Tool(m, 8)
+                   Ui.Answer(Sub(f)
+                                 Ui.Ctl(Of ComboBox)(f, "Frm3ComboBox1").SelectedItem = "Red"
+                                 Ui.Click(f, "Frm3Button2")
+                             End Sub)
+                   m.Menu.MenuItems(0).MenuItems(2).PerformClick()
+                   Assert.Equal(Color.Yellow, Box(m, "pass1").BackColor)
+                   Assert.Equal(Color.Navy, Box(m, "memo").ForeColor)
+                   Assert.Equal("*"c, Box(m, "pass2").PasswordChar)
+                   SaveAs(m, InDir("mydata.dat"))
+                   m.Dispose()
+                   Restore(InDir("PassNode.dat"), InDir("mydata.dat"))
+                   Login("user", "1111")
+                   m = Start()
+                   Assert.Equal(Color.Yellow, Box(m, "id1").BackColor)
+                   Assert.Equal(Color.Navy, Box(m, "memo").ForeColor)
+                   Assert.Equal("*"c, Box(m, "pass3").PasswordChar)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedSaveWritesUnreadablePpmFilesOnlyAndNeedsAKeyCode()
+        Ui.Run(Sub()
+                   Dim m = Started()
+                   Options(Sub(f) Ui.Ctl(Of CheckBox)(f, "Frm3CheckBox2").Checked = True)
+                   Tool(m, 8)
+                   Ui.Ok()
+                   Tool(m, 2)
+                   Options(Sub(f) Ui.Ctl(Of TextBox)(f, "Frm3TextBox1").Text = "secret")
+                   Tool(m, 8)
+                   SaveAs(m, InDir("mydata.ppm"))
+                   Assert.Equal({"オプション", "KeyCodeエラー", "オプション", "Save As"}, Ui.Seen)
+               End Sub)
+        Assert.Equal({"PassNode.ppm", "mydata.ppm"}, Directory.GetFiles(Dir).Select(AddressOf Path.GetFileName).OrderByDescending(Function(n) n))
+        Assert.DoesNotContain("ab-memo", File.ReadAllText(InDir("mydata.ppm")))
+    End Sub
+
+    <Fact>
+    Public Sub RestartWithEncryptedFilesAsksForTheKeyCodeAndShowsThem()
+        EncryptedFiles()
+        Ui.Run(Sub()
+                   KeyCode("secret")
+                   Login("user", "1111")
+                   Dim m = Start()
+                   Assert.Equal({"KeyCode入力", "ログイン"}, Ui.Seen)
+                   SelectNode(m, "A.B")
+                   Assert.Equal("abmemo", Box(m, "memo").Text)
+               End Sub)
+        Assert.Equal({"PassNode.ppm", "mydata.ppm"}, Directory.GetFiles(Dir).Select(AddressOf Path.GetFileName).OrderByDescending(Function(n) n))
+    End Sub
+
+    <Fact>
+    Public Sub AWrongKeyCodeGivesTheDamagedFileMessageAndTheStartGoesOn()
+        EncryptedFiles()
+        Ui.Run(Sub()
+                   KeyCode("wrong") : Ui.Ok()
+                   GoOn()
+                   Ui.Cancel() : Ui.Ok()
+                   Dim m = Start()
+                   Assert.Equal({"KeyCode入力", "ロードエラー", "登録／復元", "ログイン", "ロードエラー"}, Ui.Seen)
+                   Assert.Equal(0, Ui.Ctl(Of TreeView)(m, "TreeView1").Nodes.Count)
+               End Sub)
+        Assert.Equal({"PassNode.ppm", "mydata.ppm"}, Directory.GetFiles(Dir).Select(AddressOf Path.GetFileName).OrderByDescending(Function(n) n))
+    End Sub
+
+    <Fact>
+    Public Sub OpensAnEncryptedDataFileWithTheKeyCode()
+        EncryptedFiles()
+        PocketPasswordManager.Form1.EncryptFile(Files.Data(InDir("other.dat"), "A.B=other"), "secret")
+        File.Delete(InDir("other.dat"))
+        Ui.Run(Sub()
+                   KeyCode("secret")
+                   Login("user", "1111")
+                   Dim m = Start()
+                   Ui.File(InDir("other.ppm"))
+                   Tool(m, 1)
+                   SelectNode(m, "A.B")
+                   Assert.Equal("otherp2", Box(m, "pass2").Text)
+               End Sub)
+        Assert.Equal({"PassNode.ppm", "other.ppm", "mydata.ppm"}, Directory.GetFiles(Dir).Select(AddressOf Path.GetFileName).OrderByDescending(Function(n) n))
+    End Sub
+
+    <Fact>
+    Public Sub TheNextLoginAsksForTheChangedUserNameAndPassword()
+        Ui.Run(Sub()
+                   Dim m = Started()
+                   Options(Sub(f)
+                               Ui.Ctl(Of TextBox)(f, "Frm3TextBox2").Text = "taro"
+                               Ui.Ctl(Of TextBox)(f, "Frm3TextBox3").Text = "pw"
+                           End Sub)
+                   Tool(m, 8)
+                   SaveAs(m, InDir("mydata.dat"))
+                   m.Dispose()
+                   Ui.Seen.Clear()
+                   Restore(InDir("PassNode.dat"), InDir("mydata.dat"))
+                   Login("user", "1111") : Ui.Ok()
+                   Login("taro", "pw")
+                   m = Start()
+                   Assert.Equal({"登録／復元", "Open", "Open", "ログイン", "ログインエラー", "ログイン"}, Ui.Seen)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensAndCloses()
+        Ui.Run(Sub()
+                   Dim m = Started()
+                   Ui.Answer(Sub(f) Ui.Click(f, "Frm6Button1"))
+                   Tool(m, 10)
+                   Ui.Answer(Sub(f) Ui.Click(f, "Frm6Button1"))
+                   m.Menu.MenuItems(0).MenuItems(0).PerformClick()
+                   Assert.Equal({"ヘルプ", "ヘルプ"}, Ui.Seen)
+                   Assert.Empty(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "ヘルプ"))
+               End Sub)
+    End Sub
 End Class

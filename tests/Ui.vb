@@ -13,6 +13,8 @@ Public Class Ui
 
     Public Shared Sub Run(ByVal body As Action)
         Seen.Clear() : Answers.Clear() : AnsweredAt.Clear() : Filters.Clear()
+        ' Mono's file dialogs fall back to the desktop folder when the code's folder is missing.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Dim err As Exception = Nothing
         Dim t As New Threading.Thread(
             Sub()

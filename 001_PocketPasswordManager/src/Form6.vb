@@ -18,10 +18,10 @@ Public Class Form6
         Me.Frm6Label1.Name = "Frm6Label1"
         Me.Frm6Label1.Size = New System.Drawing.Size(224, 222)
         Me.Frm6Label1.Text = "PocketPasswordManager" & vbCrLf & vbCrLf & _
-            "上段のボタン: ルートノード追加 / 子・孫ノード追加 / ノード削除 / 名称変更 / すべて展開 / すべて閉じる / 入力開始 / 入力内容の登録" & vbCrLf & _
-            "下段のボタン: ノードのコピー / 切り取り / 貼り付け" & vbCrLf & _
+            "上段: ルート追加 / 子・孫追加 / 削除 / 名称変更 / すべて展開 / すべて閉じる / 入力開始 / 登録" & vbCrLf & _
+            "下段: ノードのコピー / 切り取り / 貼り付け" & vbCrLf & _
             "ツールバー: 開く / 保存 / 文字のコピー / 切り取り / 貼り付け / オプション / ヘルプ" & vbCrLf & _
-            "メニュー: 開く (データファイル) / 保存 (名前を付けて保存) / オプション (色・パスワード表示・暗号化とKeyCode・ユーザ名とパスワード) / ヘルプ"
+            "メニュー: 開く / 名前を付けて保存 / オプション (色・パスワード表示・暗号化とKeyCode・ユーザ名とパスワード) / ヘルプ"
         Me.Frm6Button1.Location = New System.Drawing.Point(80, 230)
         Me.Frm6Button1.Name = "Frm6Button1"
         Me.Frm6Button1.Size = New System.Drawing.Size(72, 28)
