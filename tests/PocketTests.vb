@@ -70,16 +70,8 @@ Public Class PocketTests
     Protected Shared Function Box(ByVal m As Form, ByVal name As String) As TextBox
         Return Ui.Ctl(Of TextBox)(m, name)
     End Function
-    Protected Shared Function Node(ByVal m As Form, ByVal path As String) As TreeNode
-        Dim n As TreeNode = Nothing
-        For Each part In path.Split("."c)
-            n = If(n Is Nothing, Ui.Ctl(Of TreeView)(m, "TreeView1").Nodes, n.Nodes).Cast(Of TreeNode)().FirstOrDefault(Function(x) x.Text = part)
-            If n Is Nothing Then Return Nothing
-        Next
-        Return n
-    End Function
     Protected Shared Sub SelectNode(ByVal m As Form, ByVal path As String)
-        Ui.Ctl(Of TreeView)(m, "TreeView1").SelectedNode = Node(m, path)
+        Ui.Ctl(Of TreeView)(m, "TreeView1").SelectedNode = Ui.Node(m, path)
     End Sub
     ''' <summary>First start with the defaults, then a tree A, A.B (with a record) and C.</summary>
     Protected Shared Function Started() As PocketPasswordManager.Form1
@@ -132,12 +124,12 @@ Public Class PocketTests
                    SelectNode(m, "A.B.E")
                    Ui.Ok() : Press(m, 3)
                    Assert.Equal({"入力画面", "入力エラー", "入力画面", "ノード重複エラー", "入力画面", "入力画面", "削除エラー", "確認!!"}, Ui.Seen)
-                   Assert.Null(Node(m, "A.B.E"))
+                   Assert.Null(Ui.Node(m, "A.B.E"))
                    Assert.Equal({"A", "C"}, Ui.Ctl(Of TreeView)(m, "TreeView1").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
                    Press(m, 5)
-                   Assert.True(Node(m, "A").IsExpanded)
+                   Assert.True(Ui.Node(m, "A").IsExpanded)
                    Press(m, 6)
-                   Assert.False(Node(m, "A").IsExpanded)
+                   Assert.False(Ui.Node(m, "A").IsExpanded)
                End Sub)
     End Sub
 
@@ -166,13 +158,13 @@ Public Class PocketTests
                    Press(m, 11)
                    SelectNode(m, "C.B")
                    Assert.Equal("ab-id", Box(m, "id1").Text)
-                   Assert.NotNull(Node(m, "A.B"))
+                   Assert.NotNull(Ui.Node(m, "A.B"))
                    Name("F") : Press(m, 1)
                    SelectNode(m, "A.B")
                    Press(m, 10)
                    SelectNode(m, "F")
                    Ui.Ok() : Press(m, 11)
-                   Assert.Null(Node(m, "A.B"))
+                   Assert.Null(Ui.Node(m, "A.B"))
                    SelectNode(m, "F.B")
                    Assert.Equal("ab-memo", Box(m, "memo").Text)
                End Sub)
@@ -225,7 +217,7 @@ Public Class PocketTests
                    m = Start()
                    SelectNode(m, "A.B")
                    Assert.Equal("ab-id", Box(m, "id1").Text)
-                   Assert.NotNull(Node(m, "C"))
+                   Assert.NotNull(Ui.Node(m, "C"))
                    Ui.File(InDir("mydata.dat"))
                    Tool(m, 1)
                    SelectNode(m, "A.B")

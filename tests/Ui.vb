@@ -101,7 +101,16 @@ Public Class Ui
     Public Shared Sub Click(ByVal f As Control, ByVal name As String)
         Click(Ctl(Of Control)(f, name))
     End Sub
-    ''' <summary>A fresh folder for one test's files.</summary>
+    ''' <summary>The node of TreeView1 at a path such as "A.B.C", or Nothing.</summary>
+    Public Shared Function Node(ByVal f As Form, ByVal path As String) As TreeNode
+        Dim n As TreeNode = Nothing
+        For Each part In path.Split("."c)
+            n = If(n Is Nothing, Ctl(Of TreeView)(f, "TreeView1").Nodes, n.Nodes).Cast(Of TreeNode)().FirstOrDefault(Function(x) x.Text = part)
+            If n Is Nothing Then Return Nothing
+        Next
+        Return n
+    End Function
+''' <summary>A fresh folder for one test's files.</summary>
     Public Shared Function TempDir() As String
         Dim d = Path.Combine(Path.GetTempPath(), "ppmtest", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
