@@ -110,7 +110,7 @@ Public Class Ui
         Next
         Return n
     End Function
-''' <summary>A fresh folder for one test's files.</summary>
+    ''' <summary>A fresh folder for one test's files.</summary>
     Public Shared Function TempDir() As String
         Dim d = Path.Combine(Path.GetTempPath(), "ppmtest", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
