@@ -96,7 +96,7 @@ Public Class PocketTests
     End Sub
 
     <Fact>
-    Public Sub FirstStartRegistersOrGoesOnThenLogsInWithTheDefaults()
+    Public Sub FirstStartGoesOnThenLogsInWithTheDefaultsOrQuitsAtTheLogin()
         Ui.Run(Sub()
                    GoOn()
                    Login("user", "bad") : Ui.Ok()
@@ -105,6 +105,12 @@ Public Class PocketTests
                    Assert.Equal({"登録／復元", "ログイン", "ログインエラー", "ログイン"}, Ui.Seen)
                    Assert.Equal(0, Ui.Ctl(Of TreeView)(m, "TreeView1").Nodes.Count)
                    Assert.True(m.Visible)
+                   m.Dispose()
+                   GoOn()
+                   Ui.Answer(Sub(f) Ui.Click(f, "Frm4Button2"))
+                   m = Start()
+                   Assert.True(m.IsDisposed)
+                   Assert.Equal({"登録／復元", "ログイン"}, Ui.Seen.Skip(4))
                End Sub)
     End Sub
 
@@ -207,17 +213,20 @@ Public Class PocketTests
     End Sub
 
     <Fact>
-    Public Sub RestartRestoresTheSavedFilesAndOpensADataFileWithoutDeletingIt()
+    Public Sub RestartRestoresTheSavedTreeWithoutDeletedNodesAndOpensADataFileWithoutDeletingIt()
         Ui.Run(Sub()
                    Dim m = Started()
                    SaveAs(m, InDir("mydata.dat"))
+                   SelectNode(m, "C")
+                   Ui.Ok() : Press(m, 3)
+                   Tool(m, 2)
                    m.Dispose()
                    Restore(InDir("PassNode.dat"), InDir("mydata.dat"))
                    Login("user", "1111")
                    m = Start()
                    SelectNode(m, "A.B")
                    Assert.Equal("ab-id", Box(m, "id1").Text)
-                   Assert.NotNull(Ui.Node(m, "C"))
+                   Assert.Null(Ui.Node(m, "C"))
                    Ui.File(InDir("mydata.dat"))
                    Tool(m, 1)
                    SelectNode(m, "A.B")

@@ -321,6 +321,7 @@ Public Class Form1
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Button As MsgBoxResult
+        If ApliExite Then Exit Sub
         Button = MsgBox("データ/パスワード/ユーザ名/" + Chr(13) + Chr(10) + "カラーが変更されていませんか？" + Chr(13) + Chr(10) + "終了前にセーブするならCancel" + Chr(13) + Chr(10) + "ボタンを押してください。" + Chr(13) + Chr(10) + "OK:PPMの終了/Cancel:PPMに戻る", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "確認！！")
 
         If Button = MsgBoxResult.Ok Then
@@ -552,6 +553,7 @@ T_EXITE:
                 End If
             End If
         End If
+        If ApliExite Then Me.Menu = Nothing ' 閉じたフォームのメニューを外す（Mono は Load の後で閉じたフォームにメニューを付けようとして落ちる）
     End Sub
 
     Private Sub user_data_load()
@@ -1647,6 +1649,14 @@ T_EXITE:
         'BinaryWriterを作成する
         '既に存在するときは、上書きする
         bw = New System.IO.BinaryWriter(fs, System.Text.Encoding.UTF8)
+        'ノード管理用定数を初期化（削除したノードを残さない）
+        For root = 0 To 10
+            For child = 0 To 5
+                For mago = 0 To 5
+                    PassNode(root, child, mago) = ""
+                Next mago
+            Next child
+        Next root
         cnt_l = Target_Nodes.Count
         'Passサーチ処理
         For root = 0 To cnt_l - 1         '//rootノードの数を取得
