@@ -201,6 +201,16 @@ Public Class FileConvTests
                    Ui.Click(f, "Button20")
                    Assert.Equal({"ルートノードの作成", "ノード重複エラー", "入力エラー", "削除エラー", "名称の変更", "ノード重複エラー"}, Ui.Seen)
                    Assert.Equal({"A", "D"}, Tree(f).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                   For Each child In {"D:B", "D:E", "D.B:X"}
+                       Tree(f).SelectedNode = Ui.Node(f, child.Split(":"c)(0))
+                       Ui.Type(child.Split(":"c)(1))
+                       Ui.Click(f, "Button19")
+                   Next
+                   Tree(f).SelectedNode = Ui.Node(f, "A.B")
+                   Ui.Click(f, "Button11")
+                   Tree(f).SelectedNode = Ui.Node(f, "D")
+                   Ui.Click(f, "Button22")
+                   Assert.Equal({"X", "C"}, Ui.Node(f, "D").Nodes.Cast(Of TreeNode)().Where(Function(n) n.Text = "B").Select(Function(n) n.Nodes(0).Text))
                End Sub)
     End Sub
 
@@ -246,6 +256,8 @@ Public Class FileConvTests
                    Ui.Click(f, "Button3")
                    Assert.Equal("1", Box(f, "TextBox13").Text)
                    Assert.Equal("1 , ", Box(f, "TextBox14").Text)
+                   Ui.Click(f, "Button6")
+                   Assert.False(Ui.Ctl(Of Button)(f, "Button6").Enabled)
                    Ui.Click(f, "Button6")
                    Ui.Click(f, "Button14")
                    Assert.Equal("d", Box(f, "TextBox1").Text)

@@ -1146,6 +1146,7 @@ no_delete:
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Call Re_Data()
+        Button6.Enabled = False
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
@@ -1286,7 +1287,7 @@ no_delete:
             End If
         Next HoldTargetNumber
         If z = 1 And SameCheckNode = True Then
-            For HoldTargetNumber = 0 To bbb - 1
+            For HoldTargetNumber = 0 To TreeView1.Nodes(target_root_index).Nodes(SameNodeNumber).GetNodeCount(False) - 1
                 For kaisonum = 0 To SAME_TREE_COPY_MAGO_NUM - 1
                     If SAME_TREE_COPY_MAGO(kaisonum) = TreeView1.Nodes(target_root_index).Nodes(SameNodeNumber).Nodes(HoldTargetNumber).Text Then
                         MsgBox("既に同じノードがあります。" & vbCrLf & "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
