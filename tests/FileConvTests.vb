@@ -21,14 +21,15 @@ Public Class FileConvTests
     Private Shared Sub Registered(ByVal f As Form)
         Ui.Ctl(Of Button)(f, "Button1").Enabled = True
     End Sub
-    ''' <summary>Opens a plain tree file (A, A.B, A.B.C, D) and its data file (records for A.B and A.B.C).</summary>
-    Private Function Loaded() As PPM_File_Conv.Form1
+    ''' <summary>Opens a plain tree file and its data file; by default the tree A, A.B, A.B.C, D with
+    ''' records for A.B and A.B.C.</summary>
+    Private Function Loaded(Optional ByVal tree As String = Nothing, Optional ByVal data As String = Nothing) As PPM_File_Conv.Form1
         Dim f = Open()
         Registered(f)
         Ui.Ctl(Of RadioButton)(f, "RadioButton2").Checked = True
-        Ui.File(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 2, {"A", "A.B", "A.B.C", "D"}))
+        Ui.File(If(tree, Files.Tree(Path.Combine(Dir, "tree.dat"), True, 2, {"A", "A.B", "A.B.C", "D"})))
         Ui.Click(f, "Button1")
-        Ui.File(Files.Data(Path.Combine(Dir, "data.dat"), "A.B=ab", "A.B.C=abc"))
+        Ui.File(If(data, Files.Data(Path.Combine(Dir, "data.dat"), "A.B=ab", "A.B.C=abc")))
         Ui.Click(f, "Button2")
         Ui.Seen.Clear()
         Return f
@@ -246,13 +247,7 @@ Public Class FileConvTests
     <Fact>
     Public Sub FindsAndDeletesRecordsWhoseNodeIsGone()
         Ui.Run(Sub()
-                   Dim f = Open()
-                   Registered(f)
-                   Ui.Ctl(Of RadioButton)(f, "RadioButton2").Checked = True
-                   Ui.File(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 3, {"A", "D"}))
-                   Ui.Click(f, "Button1")
-                   Ui.File(Files.Data(Path.Combine(Dir, "data.dat"), "A=a", "X=x", "D=d"))
-                   Ui.Click(f, "Button2")
+                   Dim f = Loaded(Files.Tree(Path.Combine(Dir, "tree.dat"), True, 3, {"A", "D"}), Files.Data(Path.Combine(Dir, "data.dat"), "A=a", "X=x", "D=d"))
                    Ui.Click(f, "Button3")
                    Assert.Equal("1", Box(f, "TextBox13").Text)
                    Assert.Equal("1 , ", Box(f, "TextBox14").Text)
