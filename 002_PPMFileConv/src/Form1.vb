@@ -251,6 +251,7 @@ Public Class Form1
 
         Try
             While rt.PeekChar <> -1
+                If kkx = 0 Then Throw New InvalidDataException() 'レコード数0のノードデータに中身のあるユーザデータは合致しない（読み進まずに回り続けないように）
 
                 For i = 0 To kkx - 1
                     pass(i).id1 = rt.ReadString
@@ -463,7 +464,7 @@ Public Class Form1
         FILE_TREE_NAME = TREE_BINARY_NAME.Substring(0, TREE_BINARY_NAME.Length - 4) & ".dat"
         Call Tree_ReSave()
         Dim fs As Stream
-        Dim wt As BinaryWriter
+        Dim wt As BinaryWriter = Nothing
         Try
             fs = New FileStream(FILE_TREE_NAME, FileMode.Create)
             wt = New BinaryWriter(fs, System.Text.Encoding.UTF8)
@@ -479,6 +480,10 @@ Public Class Form1
             wt.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Try
+                wt.Close() '書けなかったファイルも閉じる（閉じる時の同じエラーは表示済み）
+            Catch
+            End Try
             If enc_check = True Then
                 If System.IO.File.Exists(TREE_BINARY_NAME.Substring(0, TREE_BINARY_NAME.Length - 4) & ".dat") Then
                     System.IO.File.Delete(TREE_BINARY_NAME.Substring(0, TREE_BINARY_NAME.Length - 4) & ".dat")
@@ -521,6 +526,10 @@ Public Class Form1
             wt.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Try
+                wt.Close() '書けなかったファイルも閉じる（閉じる時の同じエラーは表示済み）
+            Catch
+            End Try
             If enc_check = True Then
                 If System.IO.File.Exists(DATA_BINARY_NAME.Substring(0, DATA_BINARY_NAME.Length - 4) & ".dat") Then
                     System.IO.File.Delete(DATA_BINARY_NAME.Substring(0, DATA_BINARY_NAME.Length - 4) & ".dat")
@@ -2202,6 +2211,7 @@ no_delete:
             MsgBox("暗号化ファイルが壊れていると思われます。" & vbCrLf & "データを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
             dec_error = True
             fsOut.Close()
+            fsIn.Close()
         End Try
     End Sub
     Private Shared Function ResizeBytesArray(ByVal bytes() As Byte, ByVal newSize As Integer) As Byte()
