@@ -646,7 +646,7 @@ T_EXITE:
         If user_tree_file_load Then
             pass2_load()
         End If
-        If (cr_Filename <> "0dxgkd.ppm" Or cr_Filename <> "default.ppm") And data_file_exists And Not user_tree_file_load Then
+        If (cr_Filename <> "0dxgkd.ppm" And cr_Filename <> "default.ppm") And data_file_exists And Not user_tree_file_load Then
             pass2_load()
         End If
         ' TreeとUSerのデータ不整合によるエラー出力用のフォームhideを解除する
@@ -701,6 +701,7 @@ T_EXITE:
             box3_location_y = 120
             box3_size_x = 100
             box3_size_y = 96
+            If box1_size_y = 0 Then box1_size_y = Panel1.Height '横向きで起動したときは縦向きの高さが未計算なのでデザイナの高さを使う
             Panel1.Location = New Point(box1_location_x, box1_location_y)
             Panel1.Size = New Size(myControl.Width - 15, box1_size_y)
             Label1.Visible = False
@@ -729,6 +730,7 @@ T_EXITE:
             box1_size_input_x = myControl.Width - 30
             box3_size_x = myControl.Width - box1_size_x - 32
             box3_size_y = 182
+            If box1_size_y_yoko = 0 Then box1_size_y_yoko = Panel1.Height : box1_size_y = box1_size_y_yoko '横向きで起動したときは縦向きの高さが未計算なのでデザイナの高さを使う
             Panel1.Size = New Size(box1_size_input_x, box1_size_y_yoko)
             Panel5.Size = New Size(box3_size_x, box3_size_y)
             memo.Size = New Size(box3_size_x, box3_size_y)
@@ -1864,7 +1866,7 @@ T_EXITE:
 
     Private Sub TreeFile_dat_load()
         Dim br As System.IO.BinaryReader
-        Dim fs As System.IO.FileStream
+        Dim fs As System.IO.FileStream = Nothing
         'デシリアル化するオブジェクトを読み込むファイル名
 
         Try
@@ -1897,6 +1899,7 @@ T_EXITE:
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -1971,6 +1974,7 @@ T_EXITE:
                 kkx = Val(PassNode(0, 0, 1))
                 If kkx = 0 Or kkx = 0 Then
                     MsgBox("ノードデータが存在していないかユーザデータが合致していないと思われます。", MsgBoxStyle.Exclamation, "ロードエラー")
+                    br.Close()
                     Exit Sub
                 Else
                     'メモリデータを初期化
@@ -2706,6 +2710,7 @@ T_EXITE:
             MsgBox("暗号化ファイルが壊れていると思われます。" + Chr(13) + Chr(10) + "データを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
             dec_error = True
             writer.Close()
+            reader.Close()
         End Try
 
     End Sub 'DecryptFile

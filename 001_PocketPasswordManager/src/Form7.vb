@@ -116,6 +116,7 @@ Public Class Form7
         Dim sod As New OpenFileDialog
         Dim tree_file As String
         Dim root, child, mago, i As Integer
+        Dim rt As System.IO.BinaryReader = Nothing
 
         sod.InitialDirectory = "\My Documents\"
         sod.Filter = "ノードデータ(*.dat)|*.dat"
@@ -125,7 +126,7 @@ Public Class Form7
         If sod.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         Try
-            Dim rt As New System.IO.BinaryReader(New System.IO.FileStream(tree_file, System.IO.FileMode.Open, System.IO.FileAccess.Read))
+            rt = New System.IO.BinaryReader(New System.IO.FileStream(tree_file, System.IO.FileMode.Open, System.IO.FileAccess.Read))
             For root = 0 To 10
                 For child = 0 To 5
                     For mago = 0 To 5
@@ -149,6 +150,7 @@ Public Class Form7
             rt.Close()
         Catch ex As Exception
             MsgBox("ノードデータとユーザデータが合致していないと思われます。" + Chr(13) + Chr(10) + "ユーザデータを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
+            If rt IsNot Nothing Then rt.Close()
             Exit Sub
         End Try
 
