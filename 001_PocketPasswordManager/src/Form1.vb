@@ -322,7 +322,7 @@ Public Class Form1
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Button As MsgBoxResult
         If ApliExite Then Exit Sub
-        Button = MsgBox("データ/パスワード/ユーザ名/" + Chr(13) + Chr(10) + "カラーが変更されていませんか？" + Chr(13) + Chr(10) + "終了前にセーブするならCancel" + Chr(13) + Chr(10) + "ボタンを押してください。" + Chr(13) + Chr(10) + "OK:PPMの終了/Cancel:PPMに戻る", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "確認！！")
+        Button = MsgBox("データ/パスワード/ユーザ名/" + vbCrLf + "カラーが変更されていませんか？" + vbCrLf + "終了前にセーブするならCancel" + vbCrLf + "ボタンを押してください。" + vbCrLf + "OK:PPMの終了/Cancel:PPMに戻る", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "確認！！")
 
         If Button = MsgBoxResult.Ok Then
             '  終了するフォームを閉じる
@@ -921,7 +921,7 @@ T_EXITE:
                 '１階層　対象ノードがルートノードの時
                 m = TreeView1.SelectedNode.Index        '貼り付け先選択ノード
                 If TreeView1.SelectedNode.Text = SAME_TREE_COPY_NODE Then
-                    MsgBox("既に同じノードの階層があります。" + Chr(13) + Chr(10) + "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                    MsgBox("既に同じノードの階層があります。" + vbCrLf + "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                     paste_done = 0
                     Exit Sub
                 End If
@@ -967,7 +967,7 @@ T_EXITE:
                     For j = 0 To (ins_tree_num - 1)                        '選択孫ノード配列
                         For m = 0 To SAME_TREE_COPY_MAGO_NUM - 1
                             If SAME_TREE_COPY_MAGO(m) = TreeView1.Nodes(target_root_index).Nodes(SAME_TREE_MUM).Nodes(j).Text Then
-                                MsgBox("既に同じノードがあります。" + Chr(13) + Chr(10) + "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                                MsgBox("既に同じノードがあります。" + vbCrLf + "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                                 paste_done = 0
                                 Exit Sub
                             End If
@@ -977,7 +977,7 @@ T_EXITE:
                 If ins_kai_level = 2 Then
                     For j = 0 To (ins_tree_num - 1)
                         If SAME_TREE_COPY_SUB_NODE = TreeView1.Nodes(target_root_index).Nodes(m).Nodes(j).Text Then
-                            MsgBox("既に同じノードがあります。" + Chr(13) + Chr(10) + "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                            MsgBox("既に同じノードがあります。" + vbCrLf + "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                             paste_done = 0
                             Exit Sub
                         End If
@@ -1858,7 +1858,7 @@ T_EXITE:
             End While
             loadstream.Close()
         Catch ex As Exception
-            MsgBox("INI File(ppm.ini)が見つかりません。若しくはファイルが壊れていると思われます。" + Chr(13) + Chr(10) + "正常なINI Fileが \Program Files\PocketPasswordManager\ にあることが必要です。", MsgBoxStyle.Exclamation, "INI Fileロードエラー")
+            MsgBox("INI File(ppm.ini)が見つかりません。若しくはファイルが壊れていると思われます。" + vbCrLf + "正常なINI Fileが \Program Files\PocketPasswordManager\ にあることが必要です。", MsgBoxStyle.Exclamation, "INI Fileロードエラー")
             ApliExite = True
             Application.Exit()
         End Try
@@ -2009,7 +2009,7 @@ T_EXITE:
                     cr_Filename = cr_Filename.Substring(0, cr_Filename.Length - 4) & ".dat"
                 End If
             Catch ex As Exception
-                MsgBox("ノードデータとユーザデータが合致していないと思われます。" + Chr(13) + Chr(10) + "ユーザデータを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
+                MsgBox("ノードデータとユーザデータが合致していないと思われます。" + vbCrLf + "ユーザデータを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
                 br.Close()
                 Exit Sub
             End Try
@@ -2257,9 +2257,9 @@ T_EXITE:
             pass3.PasswordChar = "*"
         Else
             PassBright = False
-            pass1.PasswordChar = Chr(0)
-            pass2.PasswordChar = Chr(0)
-            pass3.PasswordChar = Chr(0)
+            pass1.PasswordChar = vbNullChar
+            pass2.PasswordChar = vbNullChar
+            pass3.PasswordChar = vbNullChar
         End If
 
         If enc_dec Then
@@ -2298,7 +2298,7 @@ T_EXITE:
 
     Private Sub Cut_Doing()
         Dim Button As MsgBoxResult
-        Button = MsgBox("元の選択されたノード ( " + TreeNodePasteCollection.FullPath + " )を削除します。一度削除すると復活は出来ません。" + Chr(13) + Chr(10) + "Cancelの場合、コピーしますが元のデータは残ります（Copyと同様）。" + Chr(13) + Chr(10) + "OK : 削除 / Cancel : Copy", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "ノード削除確認！！")
+        Button = MsgBox("元の選択されたノード ( " + TreeNodePasteCollection.FullPath + " )を削除します。一度削除すると復活は出来ません。" + vbCrLf + "Cancelの場合、コピーしますが元のデータは残ります（Copyと同様）。" + vbCrLf + "OK : 削除 / Cancel : Copy", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "ノード削除確認！！")
 
         If Button = MsgBoxResult.Ok Then
             TreeNodePasteCollection.Remove()
@@ -2325,7 +2325,7 @@ T_EXITE:
             SameTreeNode = False
             Same_Node()
             If SameTreeNode Then
-                MsgBox("既に同じノードの階層があります。" + Chr(13) + Chr(10) + "別の名称でノードを作成して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                MsgBox("既に同じノードの階層があります。" + vbCrLf + "別の名称でノードを作成して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
             ElseIf strAns <> "" And Not SameTreeNode Then
                 TreeView1.Nodes.Insert(TreeView1.Nodes.Count, New TreeNode(strAns))     '名称入力後　root階層に挿入
             End If
@@ -2375,7 +2375,7 @@ T_EXITE:
                             SameTreeNode = False
                             Same_Node()
                             If SameTreeNode Then
-                                MsgBox("既に同じノードの階層があります。" + Chr(13) + Chr(10) + "別の名称でノードを作成して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                                MsgBox("既に同じノードの階層があります。" + vbCrLf + "別の名称でノードを作成して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                             ElseIf strAns <> "" And Not SameTreeNode Then
                                 ins_before.Nodes.Insert(0, New TreeNode(strAns))
                             End If
@@ -2461,7 +2461,7 @@ T_EXITE:
                     SameTreeNode = False
                     Call Same_Node()
                     If SameTreeNode Then
-                        MsgBox("既に同じノードの階層があります。" + Chr(13) + Chr(10) + "別のノード名で名称変更して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                        MsgBox("既に同じノードの階層があります。" + vbCrLf + "別のノード名で名称変更して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                         Exit Sub
                     End If
                 Case Is = 2                                             '二階層目
@@ -2479,7 +2479,7 @@ T_EXITE:
                     End Try
                     For m = 0 To t
                         If (strAns = TreeView1.Nodes(target_root_index).Nodes(m).Text) Then
-                            MsgBox("既に同じノードの階層があります。" + Chr(13) + Chr(10) + "別のノード名で名称変更して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                            MsgBox("既に同じノードの階層があります。" + vbCrLf + "別のノード名で名称変更して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                             Exit Sub
                         End If
                     Next
@@ -2498,7 +2498,7 @@ T_EXITE:
                     End Try
                     For m = 0 To ins_tree_num
                         If (strAns = TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes(m).Text) Then
-                            MsgBox("既に同じノードの階層があります。" + Chr(13) + Chr(10) + "別のノード名で名称変更して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
+                            MsgBox("既に同じノードの階層があります。" + vbCrLf + "別のノード名で名称変更して下さい。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                             Exit Sub
                         End If
                     Next
@@ -2707,7 +2707,7 @@ T_EXITE:
                 .Attributes = .Attributes And Not System.IO.FileAttributes.Hidden
             End With
         Catch ex As Exception
-            MsgBox("暗号化ファイルが壊れていると思われます。" + Chr(13) + Chr(10) + "データを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
+            MsgBox("暗号化ファイルが壊れていると思われます。" + vbCrLf + "データを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
             dec_error = True
             writer.Close()
             reader.Close()

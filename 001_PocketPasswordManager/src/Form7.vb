@@ -149,7 +149,7 @@ Public Class Form7
             Next
             rt.Close()
         Catch ex As Exception
-            MsgBox("ノードデータとユーザデータが合致していないと思われます。" + Chr(13) + Chr(10) + "ユーザデータを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
+            MsgBox("ノードデータとユーザデータが合致していないと思われます。" + vbCrLf + "ユーザデータを確認し再度ロードして下さい。", MsgBoxStyle.Exclamation, "ロードエラー")
             If rt IsNot Nothing Then rt.Close()
             Exit Sub
         End Try

@@ -1100,7 +1100,7 @@ no_delete:
         End If
         countcur = 0
         kesu = MsgBox("選択されたノード(" & TreeView1.SelectedNode.Text & ") を削除しますか？", MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel, "確認")
-        If kesu = 1 Then
+        If kesu = MsgBoxResult.Ok Then
             TreeView1.SelectedNode.Remove()
         End If
         RevTree = True
@@ -1199,7 +1199,7 @@ no_delete:
         Node_Delete = MsgBox("元の選択されたノード(" & TreeNodePasteCollection.FullPath & ")を削除します。" & vbCrLf & "一度削除すると復活は出来ません。" & vbCrLf & _
             "Cancelの場合、コピーしますが元のデータは残ります（Copyと同様）。" & vbCrLf & _
             "OK : 削除 / Cancel : Copy", MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel, "ノード削除確認！！")
-        If Node_Delete = 1 Then
+        If Node_Delete = MsgBoxResult.Ok Then
             TreeNodePasteCollection.Remove()
             RevTree = True
             Button27.Enabled = True '0510
