@@ -766,11 +766,9 @@ T_EXITE:
     End Sub
 
     Private Sub tree_select()
-        Dim TrTargetNode As TreeNode
         Dim TrTargetLeafNode() As TreeNode
         Dim i As Integer
 
-        TrTargetNode = Me.TreeView1.SelectedNode
         ReDim TrTargetLeafNode(TreeView1.SelectedNode.Nodes.Count - 1)  '//選択数を取得
         If TreeView1.SelectedNode.FullPath Is Nothing Then           '選択するノードはあるか　　
         Else
@@ -894,9 +892,6 @@ T_EXITE:
         Dim j As Integer
         Dim t As Integer
         Dim m As Integer
-        Dim n As Integer
-        Dim DoTreePaste As TreeNode
-        Dim DoTreePasteCollection As TreeNodeCollection
         Dim old_ins_kai_level As Integer
         Dim insert_kai_level_str() As String
         Dim ins_kai_level As String
@@ -906,8 +901,6 @@ T_EXITE:
         Dim SAME_TREE_MUM As Integer
         Dim SAME_TREE_STATUS_NUM As Integer
 
-        DoTreePaste = TreeView1.SelectedNode                '貼り付け先選択
-        DoTreePasteCollection = TreeView1.Nodes             '貼り付け先選択
         If TreeView1.SelectedNode Is Nothing Then
             MsgBox("ツリーを選択して下さい", MsgBoxStyle.Exclamation, "入力エラー")
             paste_done = 0
@@ -1525,10 +1518,8 @@ T_EXITE:
     End Sub
 
     Private Sub Select_Tree_Copy()
-        Dim my_tree_copy As TreeNode      '一時ノード保存
         Dim TrTargetLeafNode() As TreeNode
 
-        my_tree_copy = Me.TreeView1.SelectedNode
         ReDim TrTargetLeafNode(TreeView1.SelectedNode.Nodes.Count - 1)  '//選択数を取得
         Me.TreeView1.SelectedNode.Nodes.CopyTo(TrTargetLeafNode, 0)
         Me.TreeView1.Nodes.Add(RootNode).Nodes.AddRange(TrTargetLeafNode)  'copy時は相手のノードに挿入
@@ -1952,8 +1943,6 @@ T_EXITE:
 
     Private Sub pass2_load()
 
-        Dim Form7 As New Form7       'フォーム７　start
-
         If Not user_data_file_load Then
 
             Dim br As System.IO.BinaryReader
@@ -2307,11 +2296,9 @@ T_EXITE:
 
     Private Sub ImageButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer          '//関数変数 
-        Dim ins_before As TreeNode
         Dim ins_f As TreeNodeCollection
         Dim frm2 As Form2
 
-        ins_before = TreeView1.SelectedNode             'ツリー選択分岐挿入先
         ins_f = TreeView1.Nodes                         'ツリーノードを戻す
 
         frm2 = New Form2
@@ -2388,14 +2375,11 @@ T_EXITE:
 
     Private Sub ImageButton3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer          '関数変数    
-        Dim ins_before As TreeNode
         Dim ins_f As TreeNodeCollection
         Dim idx As Integer
         Dim childnode As Integer
         Dim button As MsgBoxResult
-        Dim x As Integer
 
-        ins_before = TreeView1.SelectedNode
         ins_f = TreeView1.Nodes
         idx = ins_f.Count
         If idx = 0 Then
@@ -2416,8 +2400,7 @@ T_EXITE:
         If button = MsgBoxResult.Ok Then
             For i = 0 To kkx                     'dataの件数
                 If TreeView1.SelectedNode.FullPath = pass(i).TrPass Then
-                    x = i
-                    rec_x(hhx) = x
+                    rec_x(hhx) = i
                     hhx = hhx + 1
                 End If
             Next
@@ -2432,7 +2415,6 @@ T_EXITE:
         Dim m As Integer
         Dim get_tree_name As TreeNode             '選択ツリーの変更前ノード
         Dim frm2 As Form2
-        Dim last_node_tree As Integer
         Dim FullPass_Chk() As String
         Dim kaisou As Integer           'ノードの親（root=0)、子(Child=1)、孫(Mado=3)
         Dim ins_tree_num As Integer
@@ -2453,7 +2435,6 @@ T_EXITE:
             FullPass_Chk = Split(get_tree_name.FullPath, ".")
             kaisou = FullPass_Chk.Length
             ins_tree_num = TreeView1.SelectedNode.GetNodeCount(False)     'その子親（Not all）が貼り父ノード<階層確認用子供の数で代用>
-            last_node_tree = TreeView1.SelectedNode.Index           ' 復元用のPaste Nodeの階層数　
             m = ins_tree_num                                     ' 同一ノードチェック用chlidnode 数
             Select Case kaisou
                 Case Is = 1

@@ -400,8 +400,6 @@ Public Class Form1
             Next
         Next
 
-        Dim tvnodes As TreeNodeCollection
-        tvnodes = TreeView1.Nodes
         next_root_num = TreeView1.Nodes.Count  '最終の参照階層
 
         For root = 0 To (next_root_num - 1)
@@ -559,14 +557,11 @@ Public Class Form1
         Dim j As Integer
         Dim k As Integer
 
-        Dim delete As Boolean = False
-
         'まず削除データ番号を除いて新たに並び替えを行う
         For k = 0 To kkx - 1
 no_delete:
             For tt = 0 To open_count - 1
                 If i = del_num(tt) Then
-                    delete = True
                     i = i + 1
                     GoTo no_delete
                 End If
@@ -760,7 +755,6 @@ no_delete:
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
         Dim i As Integer
-        Dim tmm As TextBox
         Dim n As TreeNode
 
         del_num(300) = 0
@@ -789,9 +783,7 @@ no_delete:
         TextBox13.Text = open_count - 1
         For i = 0 To open_count - 2
 
-            tmm = TextBox14
-
-            tmm.Text = tmm.Text & del_num(i) & " , "
+            TextBox14.Text = TextBox14.Text & del_num(i) & " , "
 
         Next i
         If open_count - 1 > 0 Then
@@ -888,9 +880,7 @@ no_delete:
     Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
 
         Dim InputTree As String
-        Dim CurPath As TreeNode
 
-        CurPath = TreeView1.SelectedNode
         Dim n_node As TreeNodeCollection = TreeView1.Nodes
         Dim kaisouTree As Integer
         kaisouTree = n_node.Count
@@ -1001,7 +991,6 @@ no_delete:
         End If
         InputTree = InputBox("変更する名称を入力して下さい。", "名称の変更", "")
         If InputTree = "" Then
-            InputTree = CurPath.Text
             Exit Sub
         End If
 
@@ -1010,8 +999,6 @@ no_delete:
         kaisical = PPITree_SUB.Length
         kaisouTree = TreeView1.SelectedNode.GetNodeCount(False)
 
-
-        sndkaisouTree = TreeView1.SelectedNode.Index
 
         bbb = kaisouTree
         Select Case (kaisical)
@@ -1074,14 +1061,11 @@ no_delete:
 
     End Sub
     Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
-        Dim countcur As Integer
         Dim countdel As Integer
         Dim kaisouTree As Integer
         Dim kesu As MsgBoxResult
-        Dim CurPath As TreeNode
         Dim n_node As TreeNodeCollection = TreeView1.Nodes
 
-        CurPath = TreeView1.SelectedNode
         kaisouTree = n_node.Count
 
         If kaisouTree = 0 Then
@@ -1098,7 +1082,6 @@ no_delete:
             MsgBox("削除できません。子または孫階層にフォルダが残っています", MsgBoxStyle.Exclamation, "削除エラー")
             Exit Sub
         End If
-        countcur = 0
         kesu = MsgBox("選択されたノード(" & TreeView1.SelectedNode.Text & ") を削除しますか？", MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel, "確認")
         If kesu = MsgBoxResult.Ok Then
             TreeView1.SelectedNode.Remove()
@@ -1233,10 +1216,8 @@ no_delete:
         Dim nodeNumber As Integer
         Dim cnt_t As Integer
         Dim kaisonum As Integer
-        Dim n_node As TreeNodeCollection = TreeView1.Nodes
         Dim SameCheckNode As Boolean
 
-        Dim bbb As Integer
         If TreeView1.SelectedNode Is Nothing Then
             MsgBox("ツリーを選択して下さい", MsgBoxStyle.Exclamation, "入力エラー")
             paste_done = 0
@@ -1275,7 +1256,6 @@ no_delete:
         kaisouTree = TreeView1.SelectedNode.GetNodeCount(True)  'nextの最終の数を調べる　＝0で最終の終わり
         SameCheckNode = False
 
-        bbb = nodeNumber
         Try
             For kaisonum = 0 To 4
                 If TreeView1.Nodes(target_root_index).Nodes(kaisonum).Text Is Nothing Then
@@ -1308,7 +1288,7 @@ no_delete:
         End If
 
         If z = 2 Then
-            For HoldTargetNumber = 0 To bbb - 1
+            For HoldTargetNumber = 0 To nodeNumber - 1
                 If SAME_TREE_COPY_SUB_NODE = TreeView1.Nodes(target_root_index).Nodes(HoldCopyNumber).Nodes(HoldTargetNumber).Text Then
                     MsgBox("既に同じノードがあります。" & vbCrLf & "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
                     paste_done = 0
@@ -1436,10 +1416,8 @@ no_delete:
 
         Dim lofi As Integer
         Dim node_setup() As TreeNode
-        Dim CurPath As TreeNode
 
 
-        CurPath = TreeView1.SelectedNode
         ReDim node_setup(TreeView1.SelectedNode.Nodes.Count - 1)
 
         If TreeView1.SelectedNode.FullPath Is Nothing Then
@@ -2033,9 +2011,7 @@ no_delete:
     End Sub
     Private Sub Select_Tree_Copy()
         Dim node_setup() As TreeNode
-        Dim CurPath As TreeNode
 
-        CurPath = TreeView1.SelectedNode
         ReDim node_setup(TreeView1.SelectedNode.Nodes.Count - 1)
 
         TreeView1.SelectedNode.Nodes.CopyTo(node_setup, 0)
