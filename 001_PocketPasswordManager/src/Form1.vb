@@ -1451,10 +1451,10 @@ T_EXITE:
 
     Private Sub Tree_Serch()
         Dim i As Integer
-        Dim ssd As Boolean
+        Dim not_found As Boolean
 
         i = 0
-        ssd = False
+        not_found = False
         For i = 0 To kkx                     'dataの件数
 
             If Target_Pass = pass(i).TrPass Then            '=で比較する
@@ -1463,58 +1463,58 @@ T_EXITE:
             Else
             End If
             If i = kkx Then
-                ssd = True
+                not_found = True
             End If
         Next
-        If ssd = True Then
+        If not_found = True Then
             kkx_num(save_num) = kkx
         End If
     End Sub
 
     Private Sub Tree_Copy_done()
-        Dim p1 As String
-        Dim p2 As String
-        Dim m As String
-        Dim n As String
-        Dim t As String
-        Dim u As String
-        Dim v As String
-        p1 = pass(kkx_num(save_num)).id1
-        If p1 Is Nothing Then
-            p1 = "id1"
+        Dim new_id1 As String
+        Dim new_pass1 As String
+        Dim new_id2 As String
+        Dim new_pass2 As String
+        Dim new_id3 As String
+        Dim new_pass3 As String
+        Dim new_memo As String
+        new_id1 = pass(kkx_num(save_num)).id1
+        If new_id1 Is Nothing Then
+            new_id1 = "id1"
         End If
-        p2 = pass(kkx_num(save_num)).pass1
-        If p2 Is Nothing Then
-            p2 = "pass1"
+        new_pass1 = pass(kkx_num(save_num)).pass1
+        If new_pass1 Is Nothing Then
+            new_pass1 = "pass1"
         End If
-        m = pass(kkx_num(save_num)).id2
-        If m Is Nothing Then
-            m = "id2"
+        new_id2 = pass(kkx_num(save_num)).id2
+        If new_id2 Is Nothing Then
+            new_id2 = "id2"
         End If
-        n = pass(kkx_num(save_num)).pass2
-        If n Is Nothing Then
-            n = "pass2"
+        new_pass2 = pass(kkx_num(save_num)).pass2
+        If new_pass2 Is Nothing Then
+            new_pass2 = "pass2"
         End If
-        t = pass(kkx_num(save_num)).id3
-        If t Is Nothing Then
-            t = "id3"
+        new_id3 = pass(kkx_num(save_num)).id3
+        If new_id3 Is Nothing Then
+            new_id3 = "id3"
         End If
-        u = pass(kkx_num(save_num)).pass3
-        If u Is Nothing Then
-            u = "pass3"
+        new_pass3 = pass(kkx_num(save_num)).pass3
+        If new_pass3 Is Nothing Then
+            new_pass3 = "pass3"
         End If
-        v = pass(kkx_num(save_num)).memo
-        If v Is Nothing Then
-            v = "freememo"
+        new_memo = pass(kkx_num(save_num)).memo
+        If new_memo Is Nothing Then
+            new_memo = "freememo"
         End If
 
-        pass(kkx).id1 = p1
-        pass(kkx).pass1 = p2
-        pass(kkx).id2 = m
-        pass(kkx).pass2 = n
-        pass(kkx).id3 = t
-        pass(kkx).pass3 = u
-        pass(kkx).memo = v
+        pass(kkx).id1 = new_id1
+        pass(kkx).pass1 = new_pass1
+        pass(kkx).id2 = new_id2
+        pass(kkx).pass2 = new_pass2
+        pass(kkx).id3 = new_id3
+        pass(kkx).pass3 = new_pass3
+        pass(kkx).memo = new_memo
     End Sub
 
     Private Sub Select_Tree_Copy()

@@ -491,14 +491,14 @@ Public Class Form1
 
         TREE_BINARY_NAME = FILE_TREE_NAME.Substring(0, FILE_TREE_NAME.Length - 4) & ".dat"
         If enc_check = True Then
-            Dim dai2 As New IO.FileInfo(FILE_TREE_NAME)
-            With dai2
+            Dim info As New IO.FileInfo(FILE_TREE_NAME)
+            With info
                 .Attributes = .Attributes And Not IO.FileAttributes.Hidden
             End With
 
         Else
-            Dim cob2 As New IO.FileInfo(FILE_TREE_NAME)
-            With cob2
+            Dim info As New IO.FileInfo(FILE_TREE_NAME)
+            With info
                 .Attributes = .Attributes And Not IO.FileAttributes.Normal
             End With
         End If
@@ -536,14 +536,14 @@ Public Class Form1
         End Try
         DATA_BINARY_NAME = FILE_DATA_NAME.Substring(0, FILE_DATA_NAME.Length - 4) & ".dat"
         If enc_check = True Or dec_error = True Then
-            Dim dai As New IO.FileInfo(FILE_DATA_NAME)
-            With dai
+            Dim info As New IO.FileInfo(FILE_DATA_NAME)
+            With info
                 .Attributes = .Attributes And Not IO.FileAttributes.Hidden
             End With
 
         Else
-            Dim cob As New IO.FileInfo(FILE_DATA_NAME)
-            With cob
+            Dim info As New IO.FileInfo(FILE_DATA_NAME)
+            With info
                 .Attributes = .Attributes And Not IO.FileAttributes.Normal
             End With
         End If
@@ -911,7 +911,7 @@ no_delete:
         Dim InputTree As String
         Dim PPITree_SUB As String()
         Dim CurPath As TreeNode
-        Dim z As String
+        Dim kaisou As String
         Dim n_node As TreeNodeCollection = TreeView1.Nodes
         Dim kaisouTree As Integer
         Dim ChangeRootNode As String
@@ -941,17 +941,17 @@ no_delete:
         TreeView1.PathSeparator = "."
         ChangeRootNode = CurPath.FullPath
         PPITree_SUB = Split(ChangeRootNode, ".")
-        z = PPITree_SUB.Length
-        If z = 3 Then
+        kaisou = PPITree_SUB.Length
+        If kaisou = 3 Then
             MsgBox("階層は３層までです", MsgBoxStyle.Exclamation, "入力エラー")
             Exit Sub
         End If
 
-        If z <= 2 Then
+        If kaisou <= 2 Then
             InputTree = InputBox("作成する子ノード名称を入力して下さい。", "子/孫ノードの追加", "")
-            If z = 1 Then
+            If kaisou = 1 Then
                 SAME_TREE_NODE = (PPITree_SUB(0) & "." & InputTree)
-            ElseIf z = 2 Then
+            ElseIf kaisou = 2 Then
                 SAME_TREE_NODE = (PPITree_SUB(0) & "." & PPITree_SUB(1) & "." & InputTree)
                 Same_KaiLevel2 = True
             End If
@@ -976,7 +976,7 @@ no_delete:
         Dim CurPath As TreeNode
         Dim CurRootPath As String
         Dim PPITree_SUB As String()
-        Dim kaisical As Integer
+        Dim kaisou As Integer
         Dim kaisouTree As Integer
         Dim sndkaisouTree As Integer
         Dim cnt_t As Integer
@@ -996,12 +996,12 @@ no_delete:
 
         CurRootPath = CurPath.FullPath
         PPITree_SUB = Split(CurRootPath, ".")
-        kaisical = PPITree_SUB.Length
+        kaisou = PPITree_SUB.Length
         kaisouTree = TreeView1.SelectedNode.GetNodeCount(False)
 
 
         bbb = kaisouTree
-        Select Case (kaisical)
+        Select Case (kaisou)
             Case 1 'Root
                 SAME_TREE_NODE = (InputTree)
                 SameTreeNode = False
@@ -1208,7 +1208,7 @@ no_delete:
     End Sub
     Private Sub TreePaste()
         Dim kaisouTree As Integer
-        Dim z As String
+        Dim kaisou As String
         Dim HoldTargetNumber As Integer
         Dim HoldCopyNumber As Integer
         Dim SameNodeNumber As Integer
@@ -1252,7 +1252,7 @@ no_delete:
         TreeView1.PathSeparator = "."
         TrTargetPass = TreeView1.SelectedNode.FullPath
         PPITree_SUB = Split(TrTargetPass, ".")
-        z = PPITree_SUB.Length
+        kaisou = PPITree_SUB.Length
         kaisouTree = TreeView1.SelectedNode.GetNodeCount(True)  'nextの最終の数を調べる　＝0で最終の終わり
         SameCheckNode = False
 
@@ -1275,7 +1275,7 @@ no_delete:
                 Exit For
             End If
         Next HoldTargetNumber
-        If z = 1 And SameCheckNode = True Then
+        If kaisou = 1 And SameCheckNode = True Then
             For HoldTargetNumber = 0 To TreeView1.Nodes(target_root_index).Nodes(SameNodeNumber).GetNodeCount(False) - 1
                 For kaisonum = 0 To SAME_TREE_COPY_MAGO_NUM - 1
                     If SAME_TREE_COPY_MAGO(kaisonum) = TreeView1.Nodes(target_root_index).Nodes(SameNodeNumber).Nodes(HoldTargetNumber).Text Then
@@ -1287,7 +1287,7 @@ no_delete:
             Next
         End If
 
-        If z = 2 Then
+        If kaisou = 2 Then
             For HoldTargetNumber = 0 To nodeNumber - 1
                 If SAME_TREE_COPY_SUB_NODE = TreeView1.Nodes(target_root_index).Nodes(HoldCopyNumber).Nodes(HoldTargetNumber).Text Then
                     MsgBox("既に同じノードがあります。" & vbCrLf & "Pasteを中断します。", MsgBoxStyle.Exclamation, "ノード重複エラー")
@@ -1296,7 +1296,7 @@ no_delete:
                 End If
             Next
         End If
-        Select Case (z)
+        Select Case (kaisou)
             Case 3 'Leaf
                 If kaisouTree = 0 Then
                     MsgBox("受側：３階層なのでコピー不可です", MsgBoxStyle.Exclamation, "入力エラー")
@@ -1414,7 +1414,7 @@ no_delete:
     End Sub
     Private Sub tree_select()
 
-        Dim lofi As Integer
+        Dim i As Integer
         Dim node_setup() As TreeNode
 
 
@@ -1519,8 +1519,8 @@ no_delete:
         SAME_TREE_COPY_SUB_NODE = TreeView1.SelectedNode.Text
         SAME_TREE_COPY_MAGO_NUM = node_setup.Length
 
-        For lofi = 0 To SAME_TREE_COPY_MAGO_NUM - 1
-            SAME_TREE_COPY_MAGO(lofi) = node_setup(lofi).Text
+        For i = 0 To SAME_TREE_COPY_MAGO_NUM - 1
+            SAME_TREE_COPY_MAGO(i) = node_setup(i).Text
         Next
         If InsertLeafNodeCount = 0 Then
             Select Case ins_kai_level
@@ -1940,20 +1940,20 @@ no_delete:
     End Sub
     Private Sub Tree_Serch()
         Dim cnt As Integer
-        Dim j As Boolean
+        Dim not_found As Boolean
 
         cnt = 0
-        j = False
+        not_found = False
         For cnt = 0 To kkx
             If Target_Pass = pass(cnt).TrPass Then 'ターゲットになるフォルダと同じパスの場合
                 kkx_num(save_num) = cnt
                 Exit For
             End If
             If cnt = kkx Then
-                j = True
+                not_found = True
             End If
         Next
-        If j = True Then
+        If not_found = True Then
             kkx_num(save_num) = kkx
         End If
     End Sub
