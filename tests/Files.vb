@@ -36,7 +36,7 @@ Public Module Files
         Return file
     End Function
 
-    ''' <summary>Each record is "TrPass=id1": the other fields are derived from id1.</summary>
+    ''' <summary>Each record is "TrPath=id1": the other fields are derived from id1.</summary>
     Public Function Data(ByVal file As String, ByVal ParamArray records() As String) As String
         Using w As New BinaryWriter(IO.File.Create(file), Text.Encoding.UTF8)
             For Each r In records

@@ -36,8 +36,8 @@ Public Class Form1
     Private box2_size_y_yoko As Integer
 
     Dim PassClip As String
-    Dim TrSelectPass As String      'ツリー選択パス（選択同時に移動ノードとして取得)
-    Dim SaveSelectPass As String    'ツリー選択パス（保存用）
+    Dim TrSelectPath As String      'ツリー選択パス（選択同時に移動ノードとして取得)
+    Dim SaveSelectPath As String    'ツリー選択パス（保存用）
 
     Dim INITIAL_LOAD_FILE As String = ("\Program Files\PocketPasswordManager\ppm.ini")
     Dim INITIAL_SAVE_FILE As String = ("\Program Files\PocketPasswordManager\ppm.ini")
@@ -63,8 +63,8 @@ Public Class Form1
     Dim ins_kai_level As String        '//Copy Toノードの最大階層取得
     Dim cel_hantei As String           '//Copy Toノードの挿入判定
 
-    Dim TrTargetPass As String      '//移動先ノードフルパス 
-    Dim Target_Pass As String      '//移動先ノードフルパス 
+    Dim TrTargetPath As String      '//移動先ノードフルパス 
+    Dim Target_Path As String      '//移動先ノードフルパス 
     Dim RootNode As String         '//中略後の移動先ノード名
     Dim paste_done As Integer             '//0:paste正常完了　0以外：paste途中異常終了 
 
@@ -773,79 +773,79 @@ T_EXITE:
         If TreeView1.SelectedNode.FullPath Is Nothing Then           '選択するノードはあるか　　
         Else
             TreeView1.PathSeparator = "."
-            TrTargetPass = Me.TreeView1.SelectedNode.FullPath
+            TrTargetPath = Me.TreeView1.SelectedNode.FullPath
             InsertLeafNodeCount = TrTargetLeafNode.Length
             Me.TreeView1.SelectedNode.Nodes.CopyTo(TrTargetLeafNode, 0)
             Select Case InsertLeafNodeCount
                 Case Is = 1
                     insert_tree_kaisou_0 = Split(TrTargetLeafNode(0).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(0).FullPath
+                    Target_Path = TrTargetLeafNode(0).FullPath
                     save_num = 0
                     Tree_Serch()
                 Case Is = 2
                     insert_tree_kaisou_0 = Split(TrTargetLeafNode(0).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(0).FullPath
+                    Target_Path = TrTargetLeafNode(0).FullPath
                     save_num = 0
                     Tree_Serch()
                     insert_tree_kaisou_1 = Split(TrTargetLeafNode(1).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(1).FullPath
+                    Target_Path = TrTargetLeafNode(1).FullPath
                     save_num = 1
                     Tree_Serch()
                 Case Is = 3
                     insert_tree_kaisou_0 = Split(TrTargetLeafNode(0).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(0).FullPath
+                    Target_Path = TrTargetLeafNode(0).FullPath
                     save_num = 0
                     Tree_Serch()
                     insert_tree_kaisou_1 = Split(TrTargetLeafNode(1).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(1).FullPath
+                    Target_Path = TrTargetLeafNode(1).FullPath
                     save_num = 1
                     Tree_Serch()
                     insert_tree_kaisou_2 = Split(TrTargetLeafNode(2).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(2).FullPath
+                    Target_Path = TrTargetLeafNode(2).FullPath
                     save_num = 2
                     Tree_Serch()
                 Case Is = 4
                     insert_tree_kaisou_0 = Split(TrTargetLeafNode(0).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(0).FullPath
+                    Target_Path = TrTargetLeafNode(0).FullPath
                     save_num = 0
                     Tree_Serch()
                     insert_tree_kaisou_1 = Split(TrTargetLeafNode(1).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(1).FullPath
+                    Target_Path = TrTargetLeafNode(1).FullPath
                     save_num = 1
                     Tree_Serch()
                     insert_tree_kaisou_2 = Split(TrTargetLeafNode(2).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(2).FullPath
+                    Target_Path = TrTargetLeafNode(2).FullPath
                     save_num = 2
                     Tree_Serch()
                     insert_tree_kaisou_3 = Split(TrTargetLeafNode(3).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(3).FullPath
+                    Target_Path = TrTargetLeafNode(3).FullPath
                     save_num = 3
                     Tree_Serch()
                 Case Is = 5
                     insert_tree_kaisou_0 = Split(TrTargetLeafNode(0).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(0).FullPath
+                    Target_Path = TrTargetLeafNode(0).FullPath
                     save_num = 0
                     Tree_Serch()
                     insert_tree_kaisou_1 = Split(TrTargetLeafNode(1).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(1).FullPath
+                    Target_Path = TrTargetLeafNode(1).FullPath
                     save_num = 1
                     Tree_Serch()
                     insert_tree_kaisou_2 = Split(TrTargetLeafNode(2).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(2).FullPath
+                    Target_Path = TrTargetLeafNode(2).FullPath
                     save_num = 2
                     Tree_Serch()
                     insert_tree_kaisou_3 = Split(TrTargetLeafNode(3).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(3).FullPath
+                    Target_Path = TrTargetLeafNode(3).FullPath
                     save_num = 3
                     Tree_Serch()
                     insert_tree_kaisou_4 = Split(TrTargetLeafNode(4).FullPath, ".")
-                    Target_Pass = TrTargetLeafNode(4).FullPath
+                    Target_Path = TrTargetLeafNode(4).FullPath
                     save_num = 4
                     Tree_Serch()
 
             End Select
-            insert_tree_kaisou = Split(TrTargetPass, ".")
-            Target_Pass = TrTargetPass
+            insert_tree_kaisou = Split(TrTargetPath, ".")
+            Target_Path = TrTargetPath
             save_num = 5
             Tree_Serch()
             ins_kai_level = insert_tree_kaisou.Length
@@ -926,8 +926,8 @@ T_EXITE:
                     target_child_index = TreeView1.SelectedNode.Index
                 End If
                 TreeView1.PathSeparator = "."
-                TrTargetPass = TreeView1.SelectedNode.FullPath
-                insert_kai_level_str = Split(TrTargetPass, ".")
+                TrTargetPath = TreeView1.SelectedNode.FullPath
+                insert_kai_level_str = Split(TrTargetPath, ".")
                 ins_kai_level = insert_kai_level_str.Length     '挿入先の階層を取得
                 ins_right_num = TreeView1.SelectedNode.GetNodeCount(True)     'その子親（All）が貼り父ノード<重複チェック用での孫の数を取得>
                 SAME_TREE_STATUS = False
@@ -994,9 +994,9 @@ T_EXITE:
                                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou(2))
                                 If copy_done = True Then               ' Copyの時
                                     Tree_Copy_done()
-                                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou(2)
+                                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou(2)
                                 ElseIf copy_done = False Then          ' Cutの時
-                                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou(2)
+                                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou(2)
                                 End If
                                 paste_done = 1
                                 If copy_done = True Then               ' Copyの時
@@ -1006,9 +1006,9 @@ T_EXITE:
                                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou(1))
                                 If copy_done = True Then               ' Copyの時
                                     Tree_Copy_done()
-                                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou(1)
+                                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou(1)
                                 ElseIf copy_done = False Then          ' Cutの時
-                                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou(1)
+                                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou(1)
                                 End If
                                 paste_done = 1
                                 If copy_done = True Then               ' Copyの時
@@ -1018,9 +1018,9 @@ T_EXITE:
                                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou(0))
                                 If copy_done = True Then               ' Copyの時
                                     Tree_Copy_done()
-                                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou(0)
+                                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou(0)
                                 ElseIf copy_done = False Then          ' Cutの時
-                                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou(0)
+                                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou(0)
                                 End If
                                 paste_done = 1
                                 If copy_done = True Then               ' Copyの時
@@ -1033,9 +1033,9 @@ T_EXITE:
                                 TreeView1.Nodes(target_root_index).Nodes.Add(insert_tree_kaisou(2))
                                 If copy_done = True Then               ' Copyの時
                                     Tree_Copy_done()
-                                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou(2)
+                                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou(2)
                                 ElseIf copy_done = False Then          ' Cutの時
-                                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou(2)
+                                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou(2)
                                 End If
                                 paste_done = 1
                                 If copy_done = True Then               ' Copyの時
@@ -1049,9 +1049,9 @@ T_EXITE:
                                 TreeView1.Nodes(target_root_index).Nodes.Add(insert_tree_kaisou(1))
                                 If copy_done = True Then               ' Copyの時
                                     Tree_Copy_done()
-                                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou(1)
+                                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou(1)
                                 ElseIf copy_done = False Then          ' Cutの時
-                                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou(1)
+                                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou(1)
                                 End If
                                 paste_done = 1
                                 If copy_done = True Then               ' Copyの時
@@ -1065,9 +1065,9 @@ T_EXITE:
                                 TreeView1.Nodes(target_root_index).Nodes.Add(insert_tree_kaisou(0))
                                 If copy_done = True Then               ' Copyの時
                                     Tree_Copy_done()
-                                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou(0)
+                                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou(0)
                                 ElseIf copy_done = False Then          ' Cutの時
-                                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou(0)
+                                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou(0)
                                 End If
                                 paste_done = 1
                                 If copy_done = True Then               ' Copyの時
@@ -1098,19 +1098,19 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 5
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
                 End If
             Case Is = 2
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(2))
@@ -1118,28 +1118,28 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 5
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
                 End If
 
             Case Is = 3
@@ -1149,36 +1149,36 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 5
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 2
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
                 End If
             Case Is = 4
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(2))
@@ -1188,44 +1188,44 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 5
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 2
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 3
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
                 End If
             Case Is = 5
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(2))
@@ -1236,53 +1236,53 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 5
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 2
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 3
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 4
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_4(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_4(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(5)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
-                    pass(kkx_num(4)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_4(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_3(2)
+                    pass(kkx_num(4)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(1) + "." + insert_tree_kaisou_4(2)
                 End If
         End Select
     End Sub
@@ -1300,12 +1300,12 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
                 End If
             Case Is = 2
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(1))
@@ -1313,19 +1313,19 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
                 End If
             Case Is = 3
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(1))
@@ -1334,28 +1334,28 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 2
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_2(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass + "." + insert_tree_kaisou_2(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath + "." + insert_tree_kaisou_2(2)
                 End If
             Case Is = 4
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(1))
@@ -1365,37 +1365,37 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 2
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_2(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 3
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_3(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
 
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass + "." + insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass + "." + insert_tree_kaisou_3(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath + "." + insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath + "." + insert_tree_kaisou_3(2)
                 End If
             Case Is = 5
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(1))
@@ -1406,44 +1406,44 @@ T_EXITE:
                 If copy_done = True Then               ' Copyの時
                     save_num = 0
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 1
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 2
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_2(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 3
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_3(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
 
                     save_num = 4
                     Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass + "." + insert_tree_kaisou_4(2)
+                    pass(kkx).TrPath = TrTargetPath + "." + insert_tree_kaisou_4(2)
                     If copy_done = True Then               ' Copyの時
                         kkx += 1
                     End If
                 ElseIf copy_done = False Then          ' Cutの時
-                    pass(kkx_num(0)).TrPass = TrTargetPass + "." + insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass + "." + insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass + "." + insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass + "." + insert_tree_kaisou_3(2)
-                    pass(kkx_num(4)).TrPass = TrTargetPass + "." + insert_tree_kaisou_4(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath + "." + insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath + "." + insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath + "." + insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath + "." + insert_tree_kaisou_3(2)
+                    pass(kkx_num(4)).TrPath = TrTargetPath + "." + insert_tree_kaisou_4(2)
                 End If
         End Select
 
@@ -1457,7 +1457,7 @@ T_EXITE:
         not_found = False
         For i = 0 To kkx                     'dataの件数
 
-            If Target_Pass = pass(i).TrPass Then            '=で比較する
+            If Target_Path = pass(i).TrPath Then            '=で比較する
                 kkx_num(save_num) = i
                 Exit For
             Else
@@ -1549,10 +1549,10 @@ T_EXITE:
         End If
         Label2.Text = TreeView1.SelectedNode.FullPath
         TreeView1.PathSeparator = "."
-        TrSelectPass = Me.TreeView1.SelectedNode.FullPath
+        TrSelectPath = Me.TreeView1.SelectedNode.FullPath
         Dim i As Integer
         For i = 0 To kkx - 1
-            If TrSelectPass = pass(i).TrPass Then            '=で比較する
+            If TrSelectPath = pass(i).TrPath Then            '=で比較する
                 id1.Text = pass(i).id1
                 id1.Enabled = True
                 pass1.Text = pass(i).pass1
@@ -1797,7 +1797,7 @@ T_EXITE:
                 bw.Write(pass(kkx_save).id3)
                 bw.Write(pass(kkx_save).pass3)
                 bw.Write(pass(kkx_save).memo)
-                bw.Write(pass(kkx_save).TrPass)
+                bw.Write(pass(kkx_save).TrPath)
             Next
             'BinaryWriterを閉じる
             bw.Close()
@@ -1917,7 +1917,7 @@ T_EXITE:
                 pass(cro).id3 = ""
                 pass(cro).pass3 = ""
                 pass(cro).memo = ""
-                pass(cro).TrPass = ""
+                pass(cro).TrPath = ""
             Next
             '
             While br.PeekChar <> -1
@@ -1929,7 +1929,7 @@ T_EXITE:
                     pass(cro).id3 = br.ReadString
                     pass(cro).pass3 = br.ReadString
                     pass(cro).memo = br.ReadString
-                    pass(cro).TrPass = br.ReadString
+                    pass(cro).TrPath = br.ReadString
                 Next
             End While
 
@@ -1975,7 +1975,7 @@ T_EXITE:
                         pass(cro).id3 = ""
                         pass(cro).pass3 = ""
                         pass(cro).memo = ""
-                        pass(cro).TrPass = ""
+                        pass(cro).TrPath = ""
                     Next
                     'データ挿入
                     While br.PeekChar <> -1
@@ -1987,7 +1987,7 @@ T_EXITE:
                             pass(cro).id3 = br.ReadString
                             pass(cro).pass3 = br.ReadString
                             pass(cro).memo = br.ReadString
-                            pass(cro).TrPass = br.ReadString
+                            pass(cro).TrPath = br.ReadString
                         Next
                     End While
                     'ファイルクローズ
@@ -2323,7 +2323,7 @@ T_EXITE:
         Dim ins_before As TreeNode
         Dim ins_f As TreeNodeCollection
         Dim idx As Integer
-        Dim TrSelectPass As String
+        Dim TrSelectPath As String
         Dim str() As String
         Dim kaisou As String
         Dim frm2 As Form2
@@ -2344,8 +2344,8 @@ T_EXITE:
                 Else
 
                     TreeView1.PathSeparator = "."
-                    TrSelectPass = TreeView1.SelectedNode.FullPath
-                    str = Split(TrSelectPass, ".")
+                    TrSelectPath = TreeView1.SelectedNode.FullPath
+                    str = Split(TrSelectPath, ".")
                     kaisou = str.Length
                     If kaisou = 3 Then
                         MsgBox("階層は３層までです", MsgBoxStyle.Exclamation, "入力エラー")
@@ -2399,7 +2399,7 @@ T_EXITE:
         button = MsgBox("選択されたノード（" + TreeView1.SelectedNode.Text + ") を削除しますか？", MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation, "確認!!")
         If button = MsgBoxResult.Ok Then
             For i = 0 To kkx                     'dataの件数
-                If TreeView1.SelectedNode.FullPath = pass(i).TrPass Then
+                If TreeView1.SelectedNode.FullPath = pass(i).TrPath Then
                     rec_x(hhx) = i
                     hhx = hhx + 1
                 End If
@@ -2415,7 +2415,7 @@ T_EXITE:
         Dim m As Integer
         Dim get_tree_name As TreeNode             '選択ツリーの変更前ノード
         Dim frm2 As Form2
-        Dim FullPass_Chk() As String
+        Dim FullPath_Chk() As String
         Dim kaisou As Integer           'ノードの親（root=0)、子(Child=1)、孫(Mado=3)
         Dim ins_tree_num As Integer
         Dim n As Integer
@@ -2432,8 +2432,8 @@ T_EXITE:
             strAns = get_tree_name.Text '変更前の名称を変更後に適用
         Else
             ' 変更後のパス整理
-            FullPass_Chk = Split(get_tree_name.FullPath, ".")
-            kaisou = FullPass_Chk.Length
+            FullPath_Chk = Split(get_tree_name.FullPath, ".")
+            kaisou = FullPath_Chk.Length
             ins_tree_num = TreeView1.SelectedNode.GetNodeCount(False)     'その子親（Not all）が貼り父ノード<階層確認用子供の数で代用>
             m = ins_tree_num                                     ' 同一ノードチェック用chlidnode 数
             Select Case kaisou
@@ -2540,7 +2540,7 @@ T_EXITE:
         s = 0
         If kkx <> 0 Then
             For p = 0 To kkx
-                If TreeView1.SelectedNode.FullPath = pass(p).TrPass And kkx <> 0 Then                     '同一ノード内容の確認
+                If TreeView1.SelectedNode.FullPath = pass(p).TrPath And kkx <> 0 Then                     '同一ノード内容の確認
                     s = 1
                     pass(p).id1 = id1.Text           '更新データのid1格納
                     pass(p).pass1 = pass1.Text       '更新データのpass1格納
@@ -2549,7 +2549,7 @@ T_EXITE:
                     pass(p).id3 = id3.Text           '更新データのid3格納
                     pass(p).pass3 = pass3.Text       '更新データのpass3格納
                     pass(p).memo = memo.Text         '更新データのmemo格納
-                    pass(p).TrPass = TreeView1.SelectedNode.FullPath        '（再現用　Treeからの構造を通知）
+                    pass(p).TrPath = TreeView1.SelectedNode.FullPath        '（再現用　Treeからの構造を通知）
                 End If
             Next p
         End If
@@ -2562,7 +2562,7 @@ T_EXITE:
             pass(kkx).id3 = id3.Text           '新規データのid3格納
             pass(kkx).pass3 = pass3.Text       '新規データのpass3格納
             pass(kkx).memo = memo.Text         '新規データのmemo格納
-            pass(kkx).TrPass = TreeView1.SelectedNode.FullPath             '（再現用　Treeからの構造を通知）
+            pass(kkx).TrPath = TreeView1.SelectedNode.FullPath             '（再現用　Treeからの構造を通知）
             kkx = kkx + 1                                           '件数を＋１
         End If
     End Sub

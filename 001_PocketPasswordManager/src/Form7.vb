@@ -145,7 +145,7 @@ Public Class Form7
                 pass(i).id3 = rt.ReadString
                 pass(i).pass3 = rt.ReadString
                 pass(i).memo = rt.ReadString
-                pass(i).TrPass = rt.ReadString
+                pass(i).TrPath = rt.ReadString
             Next
             rt.Close()
         Catch ex As Exception

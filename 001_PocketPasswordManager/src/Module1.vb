@@ -31,13 +31,13 @@ Module Module1
         Public id3 As String
         Public pass3 As String
         Public memo As String
-        Public TrPass As String
+        Public TrPath As String
         ''' <summary>
         ''' This is a value type, so editing a copy leaves pass() unchanged; assign back through the
         ''' array index.
         ''' </summary>
         Public Sub New(ByVal id1 As String, ByVal pass1 As String, ByVal id2 As String, _
-            ByVal pass2 As String, ByVal id3 As String, ByVal pass3 As String, ByVal memo As String, ByVal TrPass As String)
+            ByVal pass2 As String, ByVal id3 As String, ByVal pass3 As String, ByVal memo As String, ByVal TrPath As String)
             Me.id1 = id1
             Me.pass1 = pass1
             Me.id2 = id2
@@ -45,7 +45,7 @@ Module Module1
             Me.id3 = id3
             Me.pass3 = pass3
             Me.memo = memo
-            Me.TrPass = TrPass
+            Me.TrPath = TrPath
         End Sub
     End Structure
     ''' <summary>

@@ -10,8 +10,8 @@ Public Class Form1
         Public id3 As String
         Public pass3 As String
         Public memo As String
-        Public TrPass As String
-        Public Sub New(ByVal id1 As String, ByVal pass1 As String, ByVal id2 As String, ByVal pass2 As String, ByVal id3 As String, ByVal pass3 As String, ByVal memo As String, ByVal TrPass As String)
+        Public TrPath As String
+        Public Sub New(ByVal id1 As String, ByVal pass1 As String, ByVal id2 As String, ByVal pass2 As String, ByVal id3 As String, ByVal pass3 As String, ByVal memo As String, ByVal TrPath As String)
 
             Me.id1 = id1
             Me.pass1 = pass1
@@ -20,7 +20,7 @@ Public Class Form1
             Me.id3 = id3
             Me.pass3 = pass3
             Me.memo = memo
-            Me.TrPass = TrPass
+            Me.TrPath = TrPath
 
         End Sub
     End Structure
@@ -72,8 +72,8 @@ Public Class Form1
     Dim InsertLeafNodeCount As Integer
     Dim ins_kai_level As String
     Dim cel_hantei As String
-    Dim TrTargetPass As String
-    Dim Target_Pass As String
+    Dim TrTargetPath As String
+    Dim Target_Path As String
     Dim RootNode As String
     Dim target_root_index As Integer
     Dim target_child_index As Integer
@@ -261,7 +261,7 @@ Public Class Form1
                     pass(i).id3 = rt.ReadString
                     pass(i).pass3 = rt.ReadString
                     pass(i).memo = rt.ReadString
-                    pass(i).TrPass = rt.ReadString
+                    pass(i).TrPath = rt.ReadString
                 Next
 
             End While
@@ -519,7 +519,7 @@ Public Class Form1
                 wt.Write(pass(i).id3)
                 wt.Write(pass(i).pass3)
                 wt.Write(pass(i).memo)
-                wt.Write(pass(i).TrPass)
+                wt.Write(pass(i).TrPath)
             Next
             wt.Close()
         Catch ex As Exception
@@ -603,9 +603,9 @@ no_delete:
                 rev_pass(k).memo = "freememo"
             End If
 
-            rev_pass(k).TrPass = pass(i).TrPass.Clone
-            If rev_pass(k).TrPass Is Nothing Then
-                rev_pass(k).TrPass = ""
+            rev_pass(k).TrPath = pass(i).TrPath.Clone
+            If rev_pass(k).TrPath Is Nothing Then
+                rev_pass(k).TrPath = ""
             End If
 
             i = i + 1
@@ -622,7 +622,7 @@ no_delete:
             pass(j).id3 = ""
             pass(j).pass3 = ""
             pass(j).memo = ""
-            pass(j).TrPass = ""
+            pass(j).TrPath = ""
         Next
         '新たに並び替えしたデータをイレコ
         For j = 0 To (kkx - 1)
@@ -662,9 +662,9 @@ no_delete:
                 pass(j).memo = "freememo"
             End If
 
-            pass(j).TrPass = rev_pass(j).TrPass.Clone
-            If pass(j).TrPass Is Nothing Then
-                pass(j).TrPass = ""
+            pass(j).TrPath = rev_pass(j).TrPath.Clone
+            If pass(j).TrPath Is Nothing Then
+                pass(j).TrPath = ""
             End If
 
         Next
@@ -710,7 +710,7 @@ no_delete:
             pass(del_num(i)).id3 = ""
             pass(del_num(i)).pass3 = ""
             pass(del_num(i)).memo = ""
-            pass(del_num(i)).TrPass = ""
+            pass(del_num(i)).TrPath = ""
         Next
     End Sub
 
@@ -746,7 +746,7 @@ no_delete:
         TreeView1.PathSeparator = "."
         For Each nd In n.Nodes
             Call ActRecursive(nd)
-            If pass(wwx).TrPass = nd.FullPath Then
+            If pass(wwx).TrPath = nd.FullPath Then
                 open_num1 = True
                 Exit Sub
             End If
@@ -767,7 +767,7 @@ no_delete:
             open_num1 = False
 
             For Each n In TreeView1.Nodes
-                If pass(wwx).TrPass = n.FullPath Then open_num1 = True
+                If pass(wwx).TrPath = n.FullPath Then open_num1 = True
                 Call ActRecursive(n)
             Next n
             If open_num1 = False Then
@@ -806,7 +806,7 @@ no_delete:
         TextBox5.Text = pass(ggx).id3
         TextBox6.Text = pass(ggx).pass3
         TextBox7.Text = pass(ggx).memo
-        TextBox8.Text = pass(ggx).TrPass
+        TextBox8.Text = pass(ggx).TrPath
         TextBox9.Text = ggx
 
         view_kkx = ggx
@@ -825,7 +825,7 @@ no_delete:
         TextBox5.Text = pass(ggx).id3
         TextBox6.Text = pass(ggx).pass3
         TextBox7.Text = pass(ggx).memo
-        TextBox8.Text = pass(ggx).TrPass
+        TextBox8.Text = pass(ggx).TrPath
         TextBox9.Text = ggx
 
         view_kkx = ggx
@@ -841,7 +841,7 @@ no_delete:
         pass(ppx).id3 = TextBox5.Text
         pass(ppx).pass3 = TextBox6.Text
         pass(ppx).memo = TextBox7.Text
-        pass(ppx).TrPass = TextBox8.Text
+        pass(ppx).TrPath = TextBox8.Text
 
         ggx = ppx
 
@@ -856,7 +856,7 @@ no_delete:
         pass(kkx).id3 = TextBox5.Text
         pass(kkx).pass3 = TextBox6.Text
         pass(kkx).memo = TextBox7.Text
-        pass(kkx).TrPass = TextBox8.Text
+        pass(kkx).TrPath = TextBox8.Text
 
         kkx = kkx + 1
         ggx = kkx
@@ -873,7 +873,7 @@ no_delete:
         TextBox5.Text = pass(0).id3
         TextBox6.Text = pass(0).pass3
         TextBox7.Text = pass(0).memo
-        TextBox8.Text = pass(0).TrPass
+        TextBox8.Text = pass(0).TrPath
         TextBox9.Text = kkx
 
     End Sub
@@ -1099,7 +1099,7 @@ no_delete:
 
         max = kkx
         For num = 0 To max
-            If TreeView1.SelectedNode.FullPath = pass(num).TrPass Then
+            If TreeView1.SelectedNode.FullPath = pass(num).TrPath Then
                 TextBox1.Text = pass(num).id1
                 TextBox2.Text = pass(num).pass1
                 TextBox3.Text = pass(num).id2
@@ -1107,7 +1107,7 @@ no_delete:
                 TextBox5.Text = pass(num).id3
                 TextBox6.Text = pass(num).pass3
                 TextBox7.Text = pass(num).memo
-                TextBox8.Text = pass(num).TrPass
+                TextBox8.Text = pass(num).TrPath
                 TextBox9.Text = num
                 i = True
                 Button16.Enabled = True
@@ -1250,8 +1250,8 @@ no_delete:
 
         End If
         TreeView1.PathSeparator = "."
-        TrTargetPass = TreeView1.SelectedNode.FullPath
-        PPITree_SUB = Split(TrTargetPass, ".")
+        TrTargetPath = TreeView1.SelectedNode.FullPath
+        PPITree_SUB = Split(TrTargetPath, ".")
         kaisou = PPITree_SUB.Length
         kaisouTree = TreeView1.SelectedNode.GetNodeCount(True)  'nextの最終の数を調べる　＝0で最終の終わり
         SameCheckNode = False
@@ -1314,9 +1314,9 @@ no_delete:
                         TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou(2))
                         If copy_done = True Then		'copy->paste動作で自己ターゲットの時はトラック参照を更新する
                             Call Tree_Copy_done()
-                            pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou(2)
+                            pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou(2)
                         ElseIf copy_done = False Then			'paste動作時はcutファイル参照になるのでトラックは移動するがデータ叉更新の必要有り
-                            pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou(2)
+                            pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou(2)
                         End If
                         paste_done = 1
                         If copy_done = True Then
@@ -1326,9 +1326,9 @@ no_delete:
                         TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou(1))
                         If copy_done = True Then
                             Call Tree_Copy_done()
-                            pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou(1)
+                            pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou(1)
                         ElseIf copy_done = False Then
-                            pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou(1)
+                            pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou(1)
                         End If
                         paste_done = 1
                         If copy_done = True Then
@@ -1339,10 +1339,10 @@ no_delete:
                         TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou(0))
                         If copy_done = True Then
                             Call Tree_Copy_done()
-                            pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou(0)
+                            pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou(0)
 
                         ElseIf copy_done = False Then
-                            pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou(0)
+                            pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou(0)
                         End If
                         paste_done = 1
                         If copy_done = True Then
@@ -1357,9 +1357,9 @@ no_delete:
                         TreeView1.Nodes(target_root_index).Nodes.Add(insert_tree_kaisou(2))
                         If copy_done = True Then
                             Call Tree_Copy_done()
-                            pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou(2)
+                            pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou(2)
                         ElseIf copy_done = False Then
-                            pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou(2)
+                            pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou(2)
                         End If
                         paste_done = 1
                         If copy_done = True Then
@@ -1374,9 +1374,9 @@ no_delete:
                         TreeView1.Nodes(target_root_index).Nodes.Add(insert_tree_kaisou(1))
                         If copy_done = True Then
                             Call Tree_Copy_done()
-                            pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou(1)
+                            pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou(1)
                         ElseIf copy_done = False Then
-                            pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou(1)
+                            pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou(1)
                         End If
                         paste_done = 1
                         If copy_done = True Then
@@ -1390,9 +1390,9 @@ no_delete:
                         TreeView1.Nodes(target_root_index).Nodes.Add(insert_tree_kaisou(0))
                         If copy_done = True Then
                             Call Tree_Copy_done()
-                            pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou(0)
+                            pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou(0)
                         ElseIf copy_done = False Then
-                            pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou(0)
+                            pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou(0)
                         End If
                         paste_done = 1
                         If copy_done = True Then
@@ -1424,78 +1424,78 @@ no_delete:
             Exit Sub
         End If 'ROOT代入の判断
         TreeView1.PathSeparator = "."
-        TrTargetPass = TreeView1.SelectedNode.FullPath
+        TrTargetPath = TreeView1.SelectedNode.FullPath
         InsertLeafNodeCount = node_setup.Length		'copy leaf 総数
         TreeView1.SelectedNode.Nodes.CopyTo(node_setup, 0)
         Select Case InsertLeafNodeCount
             Case 1
                 insert_tree_kaisou_0 = Split(node_setup(0).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(0).FullPath
+                Target_Path = node_setup(0).FullPath
                 save_num = 0
                 Call Tree_Serch()
             Case 2
                 insert_tree_kaisou_0 = Split(node_setup(0).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(0).FullPath
+                Target_Path = node_setup(0).FullPath
                 save_num = 0
                 Call Tree_Serch()
                 insert_tree_kaisou_1 = Split(node_setup(1).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(1).FullPath
+                Target_Path = node_setup(1).FullPath
                 save_num = 1
                 Call Tree_Serch()
             Case 3
                 insert_tree_kaisou_0 = Split(node_setup(0).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(0).FullPath
+                Target_Path = node_setup(0).FullPath
                 save_num = 0
                 Call Tree_Serch()
                 insert_tree_kaisou_1 = Split(node_setup(1).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(1).FullPath
+                Target_Path = node_setup(1).FullPath
                 save_num = 1
                 Call Tree_Serch()
                 insert_tree_kaisou_2 = Split(node_setup(2).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(2).FullPath
+                Target_Path = node_setup(2).FullPath
                 save_num = 2
                 Call Tree_Serch()
             Case 4
                 insert_tree_kaisou_0 = Split(node_setup(0).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(0).FullPath
+                Target_Path = node_setup(0).FullPath
                 save_num = 0
                 Call Tree_Serch()
                 insert_tree_kaisou_1 = Split(node_setup(1).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(1).FullPath
+                Target_Path = node_setup(1).FullPath
                 save_num = 1
                 Call Tree_Serch()
                 insert_tree_kaisou_2 = Split(node_setup(2).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(2).FullPath
+                Target_Path = node_setup(2).FullPath
                 save_num = 2
                 Call Tree_Serch()
                 insert_tree_kaisou_3 = Split(node_setup(3).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(3).FullPath
+                Target_Path = node_setup(3).FullPath
                 save_num = 3
                 Call Tree_Serch()
             Case 5
                 insert_tree_kaisou_0 = Split(node_setup(0).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(0).FullPath
+                Target_Path = node_setup(0).FullPath
                 save_num = 0
                 Call Tree_Serch()
                 insert_tree_kaisou_1 = Split(node_setup(1).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(1).FullPath
+                Target_Path = node_setup(1).FullPath
                 save_num = 1
                 Call Tree_Serch()
                 insert_tree_kaisou_2 = Split(node_setup(2).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(2).FullPath
+                Target_Path = node_setup(2).FullPath
                 save_num = 2
                 Call Tree_Serch()
                 insert_tree_kaisou_3 = Split(node_setup(3).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(3).FullPath
+                Target_Path = node_setup(3).FullPath
                 save_num = 3
                 Call Tree_Serch()
                 insert_tree_kaisou_4 = Split(node_setup(4).FullPath, ".")	'leaf.PASS split
-                Target_Pass = node_setup(4).FullPath
+                Target_Path = node_setup(4).FullPath
                 save_num = 4
                 Call Tree_Serch()
         End Select
-        insert_tree_kaisou = Split(TrTargetPass, ".")	'root.PASS split
-        Target_Pass = TrTargetPass
+        insert_tree_kaisou = Split(TrTargetPath, ".")	'root.PASS split
+        Target_Path = TrTargetPath
         save_num = 5
         Call Tree_Serch()
 
@@ -1556,7 +1556,7 @@ no_delete:
                 If copy_done = True Then
                     save_num = 5
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1564,15 +1564,15 @@ no_delete:
 
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
 
                 End If
 
@@ -1582,7 +1582,7 @@ no_delete:
                 If copy_done = True Then
                     save_num = 5
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1590,7 +1590,7 @@ no_delete:
 
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
 
                     If copy_done = True Then
                         kkx = kkx + 1
@@ -1598,16 +1598,16 @@ no_delete:
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
 
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
                 End If
             Case 3
                 TreeView1.Nodes(target_root_index).Nodes(target_child_index).Nodes.Add(insert_tree_kaisou_0(2))
@@ -1616,21 +1616,21 @@ no_delete:
                 If copy_done = True Then
                     save_num = 5
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1638,15 +1638,15 @@ no_delete:
 
                     save_num = 2
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
                 ElseIf copy_done = False Then
-                    pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
 
                 End If
 
@@ -1658,45 +1658,45 @@ no_delete:
                 If copy_done = True Then
                     save_num = 5
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
                     save_num = 2
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 3
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
 
                 End If
 
@@ -1710,35 +1710,35 @@ no_delete:
                 If copy_done = True Then
                     save_num = 5
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
                     save_num = 2
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 3
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
@@ -1746,19 +1746,19 @@ no_delete:
 
                     save_num = 4
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_4(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_4(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(5)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1)
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
-                    pass(kkx_num(4)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_4(2)
+                    pass(kkx_num(5)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_3(2)
+                    pass(kkx_num(4)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(1) & "." & insert_tree_kaisou_4(2)
                 End If
         End Select
     End Sub
@@ -1769,12 +1769,12 @@ no_delete:
                 If copy_done = True Then
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
                 ElseIf copy_done = False Then
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
 
                 End If
 
@@ -1784,7 +1784,7 @@ no_delete:
                 If copy_done = True Then
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1792,15 +1792,15 @@ no_delete:
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
 
                 End If
 
@@ -1811,7 +1811,7 @@ no_delete:
                 If copy_done = True Then
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1819,23 +1819,23 @@ no_delete:
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 2
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_2(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass & "." & insert_tree_kaisou_2(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath & "." & insert_tree_kaisou_2(2)
 
                 End If
 
@@ -1847,14 +1847,14 @@ no_delete:
                 If copy_done = True Then
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1862,23 +1862,23 @@ no_delete:
 
                     save_num = 2
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_2(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 3
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_3(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                 ElseIf copy_done = False Then
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass & "." & insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass & "." & insert_tree_kaisou_3(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath & "." & insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath & "." & insert_tree_kaisou_3(2)
 
                 End If
 
@@ -1892,7 +1892,7 @@ no_delete:
                 If copy_done = True Then
                     save_num = 0
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1900,14 +1900,14 @@ no_delete:
 
                     save_num = 1
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 2
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_2(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_2(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
@@ -1915,25 +1915,25 @@ no_delete:
 
                     save_num = 3
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_3(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_3(2)
                     If copy_done = True Then
                         kkx = kkx + 1
                     End If
 
                     save_num = 4
                     Call Tree_Copy_done()
-                    pass(kkx).TrPass = TrTargetPass & "." & insert_tree_kaisou_4(2)
+                    pass(kkx).TrPath = TrTargetPath & "." & insert_tree_kaisou_4(2)
                     If copy_done = True Then
                         kkx = kkx + 1
 
                     End If
                 ElseIf copy_done = False Then
 
-                    pass(kkx_num(0)).TrPass = TrTargetPass & "." & insert_tree_kaisou_0(2)
-                    pass(kkx_num(1)).TrPass = TrTargetPass & "." & insert_tree_kaisou_1(2)
-                    pass(kkx_num(2)).TrPass = TrTargetPass & "." & insert_tree_kaisou_2(2)
-                    pass(kkx_num(3)).TrPass = TrTargetPass & "." & insert_tree_kaisou_3(2)
-                    pass(kkx_num(4)).TrPass = TrTargetPass & "." & insert_tree_kaisou_4(2)
+                    pass(kkx_num(0)).TrPath = TrTargetPath & "." & insert_tree_kaisou_0(2)
+                    pass(kkx_num(1)).TrPath = TrTargetPath & "." & insert_tree_kaisou_1(2)
+                    pass(kkx_num(2)).TrPath = TrTargetPath & "." & insert_tree_kaisou_2(2)
+                    pass(kkx_num(3)).TrPath = TrTargetPath & "." & insert_tree_kaisou_3(2)
+                    pass(kkx_num(4)).TrPath = TrTargetPath & "." & insert_tree_kaisou_4(2)
 
                 End If
         End Select
@@ -1945,7 +1945,7 @@ no_delete:
         cnt = 0
         not_found = False
         For cnt = 0 To kkx
-            If Target_Pass = pass(cnt).TrPass Then 'ターゲットになるフォルダと同じパスの場合
+            If Target_Path = pass(cnt).TrPath Then 'ターゲットになるフォルダと同じパスの場合
                 kkx_num(save_num) = cnt
                 Exit For
             End If
