@@ -1669,10 +1669,6 @@ T_EXITE:
                 Next mago
             Next child
         Next root
-        '検索ファイル数のエラーチェック
-        If kkx = 0 Then
-            kkx = 0
-        End If
         '
         PassNode(0, 0, 1) = kkx
         If enc_dec Then
@@ -1961,7 +1957,7 @@ T_EXITE:
             'データロード開始
             Try
                 kkx = Val(PassNode(0, 0, 1))
-                If kkx = 0 Or kkx = 0 Then
+                If kkx = 0 Then
                     MsgBox("ノードデータが存在していないかユーザデータが合致していないと思われます。", MsgBoxStyle.Exclamation, "ロードエラー")
                     br.Close()
                     Exit Sub
@@ -2660,12 +2656,7 @@ T_EXITE:
         Dim decryptor As System.Security.Cryptography.ICryptoTransform = des.CreateDecryptor()
         Dim decryptStream As New System.Security.Cryptography.CryptoStream(reader, decryptor, System.Security.Cryptography.CryptoStreamMode.Read)
         '複号化したファイルを書き込む
-        Dim writeFileName As String
-        If fileName.ToLower().EndsWith(".ppm") Then
-            writeFileName = fileName.Substring(0, fileName.Length - 4) & ".001"
-        Else
-            writeFileName = fileName.Substring(0, fileName.Length - 4) & ".001"
-        End If
+        Dim writeFileName As String = fileName.Substring(0, fileName.Length - 4) & ".001"
         Dim writer As New System.IO.FileStream(writeFileName, IO.FileMode.Create, IO.FileAccess.Write)
 
         Try

@@ -2157,12 +2157,7 @@ no_delete:
         desDecrypt = des.CreateDecryptor()
         cryptStream = New CryptoStream(fsIn, desDecrypt, CryptoStreamMode.Read)
         Dim fsOut As FileStream
-        Dim outFileName As String
-        If fileName.ToLower().EndsWith(".ppm") Then
-            outFileName = fileName.Substring(0, fileName.Length - 4) & ".001"
-        Else
-            outFileName = fileName.Substring(0, fileName.Length - 4) & ".001"
-        End If
+        Dim outFileName As String = fileName.Substring(0, fileName.Length - 4) & ".001"
         fsOut = New FileStream(outFileName, FileMode.Create, FileAccess.Write)
         Dim bs() As Byte
         Dim fi As FileInfo
