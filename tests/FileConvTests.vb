@@ -1,4 +1,4 @@
-''' <summary>002_PPMFileConv: each job run through Form1 as a user runs it.</summary>
+''' <summary>PPMFileConv: each job run through Form1 as a user runs it.</summary>
 Public Class FileConvTests
     Private ReadOnly Dir As String = Ui.TempDir()
 

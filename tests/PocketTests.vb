@@ -1,4 +1,4 @@
-''' <summary>001_PocketPasswordManager: each job run through Form1 as a user runs it, with the ini that
+''' <summary>PocketPasswordManager: each job run through Form1 as a user runs it, with the ini that
 ''' the program reads at \Program Files\PocketPasswordManager\ppm.ini pointing into a folder of the test.</summary>
 Public Class PocketTests
     Implements IDisposable
